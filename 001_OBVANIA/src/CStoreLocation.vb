@@ -42,7 +42,7 @@ Public Class CStoreLocation
         Query = Query + "'" + MySqlHelper.EscapeString(If(库位, "")) + "'"
         Query = Query + ")"
 
-        If SQL_ExeCommand(RIGHTS.StoreLocation, Query) Then
+        If SQL_ExeCommand(COL_RIGHTS.库位管理, Query) Then
             Return ERROR_CODE.SUCCESS
         Else
             Return ERROR_CODE.ACCESS
@@ -60,7 +60,7 @@ Public Class CStoreLocation
         Dim Query As String
 
         Query = "SELECT * FROM " + TABLE_NAME
-        If SQL_Query(RIGHTS.StoreLocation, Query, rTable) Then
+        If SQL_Query(COL_RIGHTS.库位管理, Query, rTable) Then
             Return ERROR_CODE.SUCCESS
         Else
             Return ERROR_CODE.ACCESS

@@ -97,7 +97,7 @@ Public Class CSupplier
 
             ' A failed command is reported as ACCESS, the same code used for every other database
             ' failure here.
-            If SQL_ExeCommand(RIGHTS.SUPPLIER, Query) Then
+            If SQL_ExeCommand(COL_RIGHTS.供应商管理, Query) Then
                 Ret = ERROR_CODE.SUCCESS
             Else
                 Ret = ERROR_CODE.ACCESS
@@ -115,7 +115,7 @@ Public Class CSupplier
             Dim Query As String
 
             Query = "SELECT 供应商ID,中文名称 FROM " & cst_TABLE_NAME
-            If SQL_Query(RIGHTS.SUPPLIER, Query, rTable) Then
+            If SQL_Query(COL_RIGHTS.供应商管理, Query, rTable) Then
                 Ret = ERROR_CODE.SUCCESS
             Else
                 Ret = ERROR_CODE.ACCESS
@@ -138,7 +138,7 @@ Public Class CSupplier
 
             Query = "SELECT `" + m_COLS_NAME(COLS.供应商ID) + "` FROM `" + cst_TABLE_NAME + "` WHERE "
             Query = Query + "`" + m_COLS_NAME(COLS.供应商ID) + "`='" + MySqlHelper.EscapeString(If(供应商ID, "")) + "'"
-            If SQL_Query(RIGHTS.SUPPLIER, Query, tables) Then
+            If SQL_Query(COL_RIGHTS.供应商管理, Query, tables) Then
                 isExist = False
                 If tables.Rows.Count > 0 Then
                     isExist = True
@@ -165,7 +165,7 @@ Public Class CSupplier
             Query = "DELETE FROM `" & cst_TABLE_NAME & "` WHERE "
 
             Query = Query + "`" + m_COLS_NAME(COLS.供应商ID) + "`= '" + MySqlHelper.EscapeString(If(供应商ID, "")) + "'"
-            If SQL_ExeCommand(RIGHTS.SUPPLIER, Query) Then
+            If SQL_ExeCommand(COL_RIGHTS.供应商管理, Query) Then
                 Ret = ERROR_CODE.SUCCESS
             Else
                 Ret = ERROR_CODE.ACCESS

@@ -49,38 +49,38 @@ Public Class Form1
         ' These two OR lines give every user READ on the stock quantity and in/out record queries.
         ' They must run before the AccessRight copies below, or those classes get the rights
         ' without READ. They change the shared Current_Rights array itself, not a local copy.
-        Current_Rights(CFormRights_ID.库存数量查询) = Current_Rights(CFormRights_ID.库存数量查询) Or RIGHTS.READ
-        Current_Rights(CFormRights_ID.出入库记录查询) = Current_Rights(CFormRights_ID.出入库记录查询) Or RIGHTS.READ
+        Current_Rights(COL_RIGHTS.仓库管理) = Current_Rights(COL_RIGHTS.仓库管理) Or RIGHTS.READ
+        Current_Rights(COL_RIGHTS.库位管理) = Current_Rights(COL_RIGHTS.库位管理) Or RIGHTS.READ
 
-        CAccountManage.AccessRight = Current_Rights(CFormRights_ID.账户管理)
-        CBOM.AccessRight = Current_Rights(CFormRights_ID.BOM管理)
-        CLogManage.AccessRight = Current_Rights(CFormRights_ID.系统记录)
-        CMaterialInOut.AccessRight = Current_Rights(CFormRights_ID.原料库存管理)
-        CPartNumber.AccessRight = Current_Rights(CFormRights_ID.料号)
-        CProductsManage.AccessRight = Current_Rights(CFormRights_ID.成品库存管理)
-        CStore.AccessRight = Current_Rights(CFormRights_ID.库存数量查询)
-        CStoreLocation.AccessRight = Current_Rights(CFormRights_ID.出入库记录查询)
-        CSupplier.AccessRight = Current_Rights(CFormRights_ID.供应商管理)
+        CAccountManage.AccessRight = Current_Rights(COL_RIGHTS.用户管理)
+        CBOM.AccessRight = Current_Rights(COL_RIGHTS.BOM管理)
+        CLogManage.AccessRight = Current_Rights(COL_RIGHTS.系统记录)
+        CMaterialInOut.AccessRight = Current_Rights(COL_RIGHTS.原料库存管理)
+        CPartNumber.AccessRight = Current_Rights(COL_RIGHTS.料号管理)
+        CProductsManage.AccessRight = Current_Rights(COL_RIGHTS.成品库存管理)
+        CStore.AccessRight = Current_Rights(COL_RIGHTS.仓库管理)
+        CStoreLocation.AccessRight = Current_Rights(COL_RIGHTS.库位管理)
+        CSupplier.AccessRight = Current_Rights(COL_RIGHTS.供应商管理)
 
         '料号管理
-        料号管理ToolStripMenuItem.Enabled = (Current_Rights(CFormRights_ID.料号) <> 0)
-        查询ToolStripMenuItem3.Enabled = ((Current_Rights(CFormRights_ID.料号) And RIGHTS.READ) <> 0)
-        录入ToolStripMenuItem2.Enabled = ((Current_Rights(CFormRights_ID.料号) And RIGHTS.WRITE) <> 0)
+        料号管理ToolStripMenuItem.Enabled = (Current_Rights(COL_RIGHTS.料号管理) <> 0)
+        查询ToolStripMenuItem3.Enabled = ((Current_Rights(COL_RIGHTS.料号管理) And RIGHTS.READ) <> 0)
+        录入ToolStripMenuItem2.Enabled = ((Current_Rights(COL_RIGHTS.料号管理) And RIGHTS.WRITE) <> 0)
         '原料库存管理
-        原料库存管理ToolStripMenuItem.Enabled = (Current_Rights(CFormRights_ID.原料库存管理) <> 0 And 料号管理ToolStripMenuItem.Enabled = True)
-        录入ToolStripMenuItem.Enabled = ((Current_Rights(CFormRights_ID.原料库存管理) And RIGHTS.WRITE) <> 0) And 查询ToolStripMenuItem3.Enabled = True
-        删除ToolStripMenuItem.Enabled = ((Current_Rights(CFormRights_ID.原料库存管理) And RIGHTS.WRITE) <> 0) And 查询ToolStripMenuItem3.Enabled = True
-        查询ToolStripMenuItem.Enabled = ((Current_Rights(CFormRights_ID.原料库存管理) And RIGHTS.READ) <> 0) And 查询ToolStripMenuItem3.Enabled = True
+        原料库存管理ToolStripMenuItem.Enabled = (Current_Rights(COL_RIGHTS.原料库存管理) <> 0 And 料号管理ToolStripMenuItem.Enabled = True)
+        录入ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.原料库存管理) And RIGHTS.WRITE) <> 0) And 查询ToolStripMenuItem3.Enabled = True
+        删除ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.原料库存管理) And RIGHTS.WRITE) <> 0) And 查询ToolStripMenuItem3.Enabled = True
+        查询ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.原料库存管理) And RIGHTS.READ) <> 0) And 查询ToolStripMenuItem3.Enabled = True
         '供应商管理
-        供应商管理ToolStripMenuItem.Enabled = ((Current_Rights(CFormRights_ID.供应商管理) And RIGHTS.WRITE) <> 0)
+        供应商管理ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.供应商管理) And RIGHTS.WRITE) <> 0)
         '账户管理
-        用户管理ToolStripMenuItem.Enabled = ((Current_Rights(CFormRights_ID.账户管理) And RIGHTS.WRITE) <> 0)
+        用户管理ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.用户管理) And RIGHTS.WRITE) <> 0)
         '系统记录
-        系统记录ToolStripMenuItem.Enabled = ((Current_Rights(CFormRights_ID.系统记录) And RIGHTS.READ) <> 0)
+        系统记录ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.系统记录) And RIGHTS.READ) <> 0)
         '财务管理
-        财务管理ToolStripMenuItem.Enabled = ((Current_Rights(CFormRights_ID.财务管理) And RIGHTS.WRITE) <> 0)
-        录入ToolStripMenuItem3.Enabled = ((Current_Rights(CFormRights_ID.财务管理) And RIGHTS.WRITE) <> 0)
-        查询ToolStripMenuItem2.Enabled = ((Current_Rights(CFormRights_ID.财务管理) And RIGHTS.READ) <> 0)
+        财务管理ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.财务管理) And RIGHTS.WRITE) <> 0)
+        录入ToolStripMenuItem3.Enabled = ((Current_Rights(COL_RIGHTS.财务管理) And RIGHTS.WRITE) <> 0)
+        查询ToolStripMenuItem2.Enabled = ((Current_Rights(COL_RIGHTS.财务管理) And RIGHTS.READ) <> 0)
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -131,7 +131,7 @@ Public Class Form1
     Private Sub 系统记录ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 系统记录ToolStripMenuItem.Click
         ' The rights are checked again on click, not only through the menu's Enabled state. A
         ' nonzero And result counts as True, so any READ bit passes.
-        If (Current_Rights(CFormRights_ID.系统记录) And RIGHTS.READ) Then
+        If (Current_Rights(COL_RIGHTS.系统记录) And RIGHTS.READ) Then
 
         Else
             MsgBox("权限不足，请联系管理员!")
@@ -167,7 +167,7 @@ Public Class Form1
     Private Sub 录入ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 录入ToolStripMenuItem.Click
         ' Only WRITE on 原料库存管理 opens the stock-in window. Without it the method returns before any
         ' window is created.
-        If (Current_Rights(CFormRights_ID.原料库存管理) And RIGHTS.WRITE) Then
+        If (Current_Rights(COL_RIGHTS.原料库存管理) And RIGHTS.WRITE) Then
 
         Else
             MsgBox("权限不足，请联系管理员!")
@@ -197,7 +197,7 @@ Public Class Form1
     End Sub
 
     Private Sub 删除ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 删除ToolStripMenuItem.Click
-        If (Current_Rights(CFormRights_ID.原料库存管理) And RIGHTS.WRITE) Then
+        If (Current_Rights(COL_RIGHTS.原料库存管理) And RIGHTS.WRITE) Then
 
         Else
             MsgBox("权限不足，请联系管理员!")

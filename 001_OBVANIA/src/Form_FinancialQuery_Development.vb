@@ -23,7 +23,7 @@ Public Class Form_FinancialQuery_Development
         m_Table.Rows.Clear()
         m_Table.Columns.Clear()
 
-        If SQL_Query(mdl_Defs.RIGHTS.RIGHTS_FINANCIAL_ALL And mdl_Defs.RIGHTS.RIGHTS_VIEW, strSql, m_Table) Then
+        If SQL_Query(CType(COL_RIGHTS.财务管理, RIGHTS), strSql, m_Table) Then
             QueryAllFinancialItems = True
         End If
     End Function

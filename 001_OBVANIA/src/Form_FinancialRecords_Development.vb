@@ -624,7 +624,7 @@ Public Class Form_FinancialRecords_Development
 
             ' Stops at the first failed insert. Rows inserted before it stay stored, and the grid
             ' already holds the new balances.
-            If Not mdl_SQLAccessManage.SQL_ExeCommand(mdl_Defs.RIGHTS.财务Development, FullSql) Then
+            If Not mdl_SQLAccessManage.SQL_ExeCommand(COL_RIGHTS.财务管理, FullSql) Then
                 retBool = False
                 Exit For
             End If
@@ -679,7 +679,7 @@ Public Class Form_FinancialRecords_Development
         m_Table.Rows.Clear()
         m_Table.Columns.Clear()
 
-        If mdl_SQLAccessManage.SQL_Query(mdl_Defs.RIGHTS.财务Development, sql, m_Table) Then
+        If mdl_SQLAccessManage.SQL_Query(COL_RIGHTS.财务管理, sql, m_Table) Then
             Try
                 ' An empty table leaves no row 0, and a NULL or non-numeric balance makes CDbl
                 ' throw. Both are swallowed here, so the start balance stays 0 and the function

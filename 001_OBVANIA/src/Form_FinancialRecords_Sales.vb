@@ -624,7 +624,7 @@ Public Class Form_FinancialRecords_Sales
                 lSql = lCommand + "(" + lItemValue + ") values(" + lValue + ")"
 
                 '执行sql查询操作
-                If (SQL_ExeCommand(RIGHTS.GROUP_FINANCE, lSql) = False) Then
+                If (SQL_ExeCommand(COL_RIGHTS.财务管理, lSql) = False) Then
                     lSaveOK = False
                     Exit For
 
@@ -690,7 +690,7 @@ Public Class Form_FinancialRecords_Sales
         ' Rows and columns are both cleared so m_Table holds only this query's single column.
         m_Table.Rows.Clear()
         m_Table.Columns.Clear()
-        If (SQL_Query(RIGHTS.GROUP_FINANCE, lSQL, m_Table) = True) Then
+        If (SQL_Query(COL_RIGHTS.财务管理, lSQL, m_Table) = True) Then
             Try
                 ' An empty table has no row 0; the exception is swallowed, rBalance stays 0 and
                 ' the function still returns True, so the first batch starts from zero.

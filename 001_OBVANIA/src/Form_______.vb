@@ -124,7 +124,7 @@ Public Class Form_合并备料查询
         dataTable.Rows.Clear()
         dataTable.Columns.Clear()
 
-        If (SQL_Query(RIGHTS.All, cmdtext, dataTable)) Then
+        If (SQL_Query(COL_RIGHTS.料号管理, cmdtext, dataTable)) Then
             return_val = True
         End If
 
@@ -142,7 +142,7 @@ Public Class Form_合并备料查询
         m_Table.Columns.Clear()
         isExist = False
 
-        If (SQL_Query(RIGHTS.All, cmdtext, m_Table)) Then
+        If (SQL_Query(COL_RIGHTS.料号管理, cmdtext, m_Table)) Then
             If (m_Table.Rows.Count > 0) Then
                 ' Column 3 of the CHECK TABLE result is Msg_text. Only "OK" in the first row
                 ' counts as the table existing.

@@ -15,7 +15,7 @@ Public Class LoginForm1
                 Case "读写"
                     rRight(i) = RIGHTS.READ_WRITE
                 Case "管理"
-                    rRight(i) = RIGHTS.MANAGER
+                    rRight(i) = RIGHTS.READ_WRITE Or RIGHTS.MANAGE
                 Case Else
                     rRight(i) = RIGHTS.NONE
             End Select

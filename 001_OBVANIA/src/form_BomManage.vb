@@ -769,19 +769,19 @@ Public Class form_BomManage
         GrdSourceBom.AutoRedraw = False
         For h As Integer = 0 To dt.Rows.Count - 1
             '注释
-            GrdSourceBom.Cell(h + 1, SourceGridCols.注释).Text = dt(h)(String.Format("{0}", SourceGridCols.注释.ToString)).ToString
+            GrdSourceBom.Cell(h + 1, SourceGridCols.注释).Text = dt.Rows(h)(String.Format("{0}", SourceGridCols.注释.ToString)).ToString
             '使用位置
-            GrdSourceBom.Cell(h + 1, SourceGridCols.使用位置).Text = dt(h)(String.Format("{0}", SourceGridCols.使用位置.ToString)).ToString
+            GrdSourceBom.Cell(h + 1, SourceGridCols.使用位置).Text = dt.Rows(h)(String.Format("{0}", SourceGridCols.使用位置.ToString)).ToString
             '型号
-            GrdSourceBom.Cell(h + 1, SourceGridCols.型号).Text = dt(h)(String.Format("{0}", SourceGridCols.型号.ToString)).ToString
+            GrdSourceBom.Cell(h + 1, SourceGridCols.型号).Text = dt.Rows(h)(String.Format("{0}", SourceGridCols.型号.ToString)).ToString
             '用量
-            GrdSourceBom.Cell(h + 1, SourceGridCols.用量).Text = dt(h)(String.Format("{0}", SourceGridCols.用量.ToString)).ToString
+            GrdSourceBom.Cell(h + 1, SourceGridCols.用量).Text = dt.Rows(h)(String.Format("{0}", SourceGridCols.用量.ToString)).ToString
             '校验
-            GrdSourceBom.Cell(h + 1, SourceGridCols.校验).Text = dt(h)(String.Format("{0}", SourceGridCols.校验.ToString)).ToString
+            GrdSourceBom.Cell(h + 1, SourceGridCols.校验).Text = dt.Rows(h)(String.Format("{0}", SourceGridCols.校验.ToString)).ToString
             '工艺流程
-            GrdSourceBom.Cell(h + 1, SourceGridCols.工艺流程).Text = dt(h)(String.Format("{0}", SourceGridCols.工艺流程.ToString)).ToString
+            GrdSourceBom.Cell(h + 1, SourceGridCols.工艺流程).Text = dt.Rows(h)(String.Format("{0}", SourceGridCols.工艺流程.ToString)).ToString
             '料号PN
-            GrdSourceBom.Cell(h + 1, SourceGridCols.料号PN).Text = dt(h)(String.Format("{0}", SourceGridCols.料号PN.ToString)).ToString
+            GrdSourceBom.Cell(h + 1, SourceGridCols.料号PN).Text = dt.Rows(h)(String.Format("{0}", SourceGridCols.料号PN.ToString)).ToString
         Next
         GrdSourceBom.AutoRedraw = True
         GrdSourceBom.Refresh()
@@ -1121,7 +1121,7 @@ Public Class form_BomManage
 
         ' The selected column order must match QueueGridCols from 料号PN onward. Column 0 of the
         ' bound grid is the row number.
-        SqlCmd = "SELECT `" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.料号PN) & "`" & "," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.料号名称) & "`" & "," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.规格描述) & "`" & "," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.单位) & "`," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.单重) & "`," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.供应商ID) & "`" &
+        SqlCmd = "SELECT `" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.料号PN) & "`" & "," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.物料名称) & "`" & "," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.规格描述) & "`" & "," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.单位) & "`," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.单重) & "`," & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.供应商ID) & "`" &
                     ", `" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.序号) & "`"
         SqlCmd = SqlCmd & " FROM " & "`" & CPartNumber.cst_TABLE_NAME & "`"
 
@@ -1157,7 +1157,7 @@ Public Class form_BomManage
                     Else
                         SqlCmd = SqlCmd & " AND "
                     End If
-                    SqlCmd = SqlCmd & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.料号名称) & "`"
+                    SqlCmd = SqlCmd & "`" & CPartNumber.m_COLS_NAME(CPartNumber.COLS.物料名称) & "`"
                     SqlCmd = SqlCmd & " COLLATE gbk_chinese_ci "
                     SqlCmd = SqlCmd & " LIKE '%"
                     SqlCmd = SqlCmd & MySqlHelper.EscapeString(GetLikeString(pns(i))) & "%'"

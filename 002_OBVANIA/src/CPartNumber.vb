@@ -173,7 +173,7 @@ Public Class CPartNumber
                               ByRef 单重 As Double, _
                               ByRef 图片 As Byte(), _
                               ByRef 供应商ID As String) As ERROR_CODE
-        If (AccessRight And RIGHTS.READ_ONLY) = 0 Then Return ERROR_CODE.NORIGHT
+        If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         ' 料号PN is compared with the column's own collation here, unlike CheckPartNumber.
         Dim qcmd As String = "SELECT * FROM " + cst_TABLE_NAME + " WHERE "
         qcmd += m_COLS_NAME(COLS.料号PN) + " = '" & SqlText(料号PN) & "'"
@@ -212,7 +212,7 @@ Public Class CPartNumber
                                ByRef 单位 As String, _
                                ByRef 单重 As Double, _
                                ByRef 供应商ID As String) As ERROR_CODE
-        If (AccessRight And RIGHTS.READ_ONLY) = 0 Then Return ERROR_CODE.NORIGHT
+        If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         ' This still selects every column, including 图片; only the copying below leaves it out.
         Dim qcmd As String = "SELECT * FROM " + cst_TABLE_NAME + " WHERE "
         qcmd += m_COLS_NAME(COLS.料号PN) + " = '" & SqlText(料号PN) & "'"
@@ -230,7 +230,7 @@ Public Class CPartNumber
 
     Public Function QueryItemIndex(ByVal 料号PN As String, _
                                    ByRef 序号 As Integer) As ERROR_CODE
-        If (AccessRight And RIGHTS.READ_ONLY) = 0 Then Return ERROR_CODE.NORIGHT
+        If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         Dim qcmd As String = "SELECT `" + m_COLS_NAME(COLS.序号) + "` " & _
                              " FROM " + cst_TABLE_NAME + " WHERE "
         qcmd += m_COLS_NAME(COLS.料号PN) + " = '" & SqlText(料号PN) & "'"
@@ -251,7 +251,7 @@ Public Class CPartNumber
     Public Function QueryInformation(ByRef Count As Integer, _
                                    ByRef minIndex As Integer, _
                                    ByRef maxIndex As Integer) As ERROR_CODE
-        If (AccessRight And RIGHTS.READ_ONLY) = 0 Then Return ERROR_CODE.NORIGHT
+        If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         Dim qcmd As String = "SELECT COUNT(`" + m_COLS_NAME(COLS.序号) + "`), " + _
                              "MIN(`" + m_COLS_NAME(COLS.序号) + "`), " + _
                              "MAX(`" + m_COLS_NAME(COLS.序号) + "`) " + _
@@ -275,7 +275,7 @@ Public Class CPartNumber
 
     Public Function CheckPartNumber(ByVal 料号PN As String, _
                                    ByRef isExist As Boolean) As ERROR_CODE
-        If (AccessRight And RIGHTS.READ_ONLY) = 0 Then Return ERROR_CODE.NORIGHT
+        If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         Dim qCmd As String = "SELECT `" & m_COLS_NAME(COLS.料号PN) & "` FROM `" & cst_TABLE_NAME & "` WHERE "
         ' gbk_chinese_ci is case-insensitive, so "ab-01" matches a stored "AB-01".
         qCmd += "`" & m_COLS_NAME(COLS.料号PN) & "` COLLATE gbk_chinese_ci ='" + SqlText(料号PN) + "'"
@@ -296,7 +296,7 @@ Public Class CPartNumber
     ''' read rights it returns the numeric value of ERROR_CODE.NORIGHT and leaves isExist unset.
     ''' </summary>
     Public Function GetStockSum(ByVal 仓库 As String, ByVal 库位 As String, ByRef isExist As Boolean) As Integer
-        If (AccessRight And RIGHTS.READ_ONLY) = 0 Then Return ERROR_CODE.NORIGHT
+        If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         Dim qCmd As String = "SELECT `库位库存` FROM `原料库存表` WHERE "
         qCmd += "`仓库` COLLATE gbk_chinese_ci ='" + SqlText(仓库) + "' AND `库位` COLLATE gbk_chinese_ci ='" + SqlText(库位) + "'"
         Dim tbl As DataTable = New DataTable

@@ -62,7 +62,7 @@ Public Class CStore
     Public Function QueryAll(ByRef rTable As DataTable) As ERROR_CODE
         ' The read-only right is enough here. COLS gives the column positions only if the table's
         ' column order matches it.
-        If (AccessRight And RIGHTS.READ_ONLY) = 0 Then Return ERROR_CODE.NORIGHT
+        If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         Dim qcmd As String = "SELECT * FROM " + cst_TABLE_NAME
         If SQL_Query(CType(11, RIGHTS), qcmd, rTable) Then
             Return ERROR_CODE.SUCCESS

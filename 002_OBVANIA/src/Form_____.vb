@@ -29,7 +29,7 @@ Public Class Form_备份管理
         bReturn = False
 
         ' AndAlso runs the insert only after the create succeeded.
-        If SQL_ExeCommand(RIGHTS.CREATOR, strSQL_Create) AndAlso SQL_ExeCommand(RIGHTS.CREATOR, strSQL_Insert) Then
+        If SQL_ExeCommand(COL_RIGHTS.用户管理, strSQL_Create) AndAlso SQL_ExeCommand(COL_RIGHTS.用户管理, strSQL_Insert) Then
             bReturn = True
         End If
 
@@ -57,7 +57,7 @@ Public Class Form_备份管理
         m_Table.Columns.Clear() '清空列
         isExist = False
 
-        If SQL_Query(RIGHTS.CREATOR, strSQL, m_Table) = True Then
+        If SQL_Query(COL_RIGHTS.用户管理, strSQL, m_Table) = True Then
             If m_Table.Rows.Count > 0 Then
                 ' CHECK TABLE returns Table, Op, Msg_type and Msg_text, so index 3 is Msg_text. A
                 ' missing table gives an error row instead of a failed query, so the result is
@@ -87,7 +87,7 @@ Public Class Form_备份管理
 
         bReturn = False
 
-        If SQL_ExeCommand(RIGHTS.CREATOR, strSQL) = True Then
+        If SQL_ExeCommand(COL_RIGHTS.用户管理, strSQL) = True Then
             bReturn = True
         End If
 
@@ -113,7 +113,7 @@ Public Class Form_备份管理
 
         bReturn = False
 
-        If SQL_Query(RIGHTS.CREATOR, strSQL, tbRetult) = True Then
+        If SQL_Query(COL_RIGHTS.用户管理, strSQL, tbRetult) = True Then
             bReturn = True
             nameList.Clear()
             For i = 0 To tbRetult.Rows.Count - 1

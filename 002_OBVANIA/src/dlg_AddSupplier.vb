@@ -34,7 +34,7 @@ Public Class dlg_AddSupplier
         Grid1.Cell(0, 0).Text = "字段名称"
         Grid1.Cell(0, 1).Text = "值"
         ' WHERE 0 matches no rows, so only the column list comes back.
-        If SQL_Query(RIGHTS.Supplier, "SELECT * FROM `" & CSupplier.cst_TABLE_NAME & "` WHERE 0", rTable) Then
+        If SQL_Query(COL_RIGHTS.供应商管理, "SELECT * FROM `" & CSupplier.cst_TABLE_NAME & "` WHERE 0", rTable) Then
             Dim iR As Integer = 1
             For I As Integer = 0 To rTable.Columns.Count - 1 Step 1
                 Grid1.Rows += 1

@@ -879,6 +879,18 @@ Namespace My
                 Me("FORM_合并用料查询_HEIGHT") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property strDomain() As String
+            Get
+                Return CType(Me("strDomain"),String)
+            End Get
+            Set
+                Me("strDomain") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

@@ -1,0 +1,90 @@
+Imports System.Reflection
+
+''' <summary>
+''' Test helper: runs the program's code and answers the windows it opens modally, so that no test
+''' waits on a message box. Message boxes are recorded and answered; any other modal window is
+''' handed to a callback that runs inside that window's modal loop.
+''' </summary>
+Public Module Ui
+    Public ReadOnly Messages As New List(Of String)
+    Private m_Replies As New Queue(Of MsgBoxResult)
+    Private m_OnDialog As Action(Of Form)
+    Private m_Failure As Exception
+    Private ReadOnly m_Seen As New HashSet(Of Form)
+    Private WithEvents m_Watch As New Timer With {.Interval = 40}
+
+    ''' <summary>
+    ''' Runs action; each message box it shows is recorded in Messages and answered with the next
+    ''' reply (Yes or OK when none is left).
+    ''' </summary>
+    Public Function Run(action As Action, ParamArray replies() As MsgBoxResult) As List(Of String)
+        Return RunWith(action, Nothing, replies)
+    End Function
+
+    ''' <summary>As Run; onDialog gets each other modal window and must close it.</summary>
+    Public Function RunWith(action As Action, onDialog As Action(Of Form), ParamArray replies() As MsgBoxResult) As List(Of String)
+        Messages.Clear()
+        m_Replies = New Queue(Of MsgBoxResult)(replies)
+        m_OnDialog = onDialog
+        m_Failure = Nothing
+        m_Watch.Start()
+        Try
+            action()
+            Application.DoEvents()
+        Finally
+            m_Watch.Stop()
+            m_OnDialog = Nothing
+        End Try
+        If m_Failure IsNot Nothing Then Throw New Exception("In a modal window: " & m_Failure.Message, m_Failure)
+        Return Messages
+    End Function
+
+    ''' <summary>
+    ''' Logs in through LoginForm1 (server box localhost) and runs body while the main window is
+    ''' open, then leaves it through 退出. Returns the messages shown.
+    ''' </summary>
+    Public Function LoggedIn(user As String, password As String, body As Action(Of Form1), ParamArray replies() As MsgBoxResult) As List(Of String)
+        Dim login As New LoginForm1
+        login.Show()
+        login.txtDomain.Text = "localhost"
+        login.UsernameTextBox.Text = user
+        login.PasswordTextBox.Text = password
+        Dim result = RunWith(Sub() login.OK.PerformClick(),
+                             Sub(f)
+                                 Dim main = TryCast(f, Form1)
+                                 If main Is Nothing Then f.Close() : Return
+                                 Try
+                                     body(main)
+                                 Finally
+                                     main.退出ToolStripMenuItem.PerformClick()
+                                 End Try
+                             End Sub, replies)
+        If Not login.IsDisposed Then login.Dispose()
+        Return result
+    End Function
+
+    Private Sub m_Watch_Tick(sender As Object, e As EventArgs) Handles m_Watch.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not f.Visible OrElse Not f.Modal OrElse m_Seen.Contains(f) Then Continue For
+            If f.GetType().Name = "MessageBoxForm" Then
+                Dim field = Function(name As String) f.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                Messages.Add(CStr(field("msgbox_text")))
+                Dim yesNo = CType(field("msgbox_buttons"), MessageBoxButtons) >= MessageBoxButtons.YesNoCancel
+                Dim reply = If(m_Replies.Count > 0, m_Replies.Dequeue(), If(yesNo, MsgBoxResult.Yes, MsgBoxResult.Ok))
+                f.DialogResult = CType(reply, DialogResult)
+            ElseIf m_OnDialog IsNot Nothing Then
+                m_Seen.Add(f)
+                Dim handler = m_OnDialog
+                ' Run outside the timer's tick, so that message boxes the handler opens are answered too.
+                f.BeginInvoke(New MethodInvoker(Sub()
+                                                    Try
+                                                        handler(f)
+                                                    Catch ex As Exception
+                                                        m_Failure = ex
+                                                        If f.Visible Then f.Close()
+                                                    End Try
+                                                End Sub))
+            End If
+        Next
+    End Sub
+End Module
