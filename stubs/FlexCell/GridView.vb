@@ -260,7 +260,7 @@ Namespace FlexCell
             End If
             Dim text = If(d Is Nothing, "", d.Text)
             If c = 0 AndAlso r >= FixedRows Then
-                If r >= Rows Then text = "*" Else If DisplayRowNumber Then text = (r - FixedRows + 1).ToString()
+                If r >= Rows Then text = "*" Else If DisplayRowNumber Then text = (r - FixedRows + 1).ToString() : d = Nothing
                 If DisplayRowArrow AndAlso r = mCurRow AndAlso Not mSelHidden Then
                     Dim cy = rc.Top + rc.Height \ 2
                     g.FillPolygon(Brushes.Black, {New Point(rc.Left + 3, cy - 4), New Point(rc.Left + 7, cy), New Point(rc.Left + 3, cy + 4)})
