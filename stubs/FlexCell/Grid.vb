@@ -45,22 +45,14 @@ Namespace FlexCell
         Public Class SelChangeEventArgs
             Inherits EventArgs
             Public ReadOnly Property FirstRow As Integer
-            Public ReadOnly Property FirstCol As Integer
-            Public ReadOnly Property LastRow As Integer
-            Public ReadOnly Property LastCol As Integer
-            Friend Sub New(firstRow As Integer, firstCol As Integer, lastRow As Integer, lastCol As Integer)
-                Me.FirstRow = firstRow : Me.FirstCol = firstCol : Me.LastRow = lastRow : Me.LastCol = lastCol
+            Friend Sub New(firstRow As Integer)
+                Me.FirstRow = firstRow
             End Sub
         End Class
 
         Public Class BeforeUserDeleteRowEventArgs
             Inherits EventArgs
-            Public ReadOnly Property FirstRow As Integer
-            Public ReadOnly Property LastRow As Integer
             Public Property Cancel As Boolean
-            Friend Sub New(firstRow As Integer, lastRow As Integer)
-                Me.FirstRow = firstRow : Me.LastRow = lastRow
-            End Sub
         End Class
 
         Public Event CellChange(Sender As Object, e As CellChangeEventArgs)
@@ -286,15 +278,8 @@ Namespace FlexCell
             End Set
         End Property
 
-        Private mBackColor1 As Color = Color.White
-        Public Property BackColor1 As Color
-            Get
-                Return mBackColor1
-            End Get
-            Set(value As Color)
-                mBackColor1 = value : Changed()
-            End Set
-        End Property
+        ''' <summary>The normal cell background.</summary>
+        Public ReadOnly Property BackColor1 As Color = Color.White
 
         Private mBackColorFixed As Color = SystemColors.Control
         Public Property BackColorFixed As Color

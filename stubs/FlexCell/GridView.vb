@@ -343,7 +343,7 @@ Namespace FlexCell
             mRowSel = (SelectionMode = SelectionModeEnum.ByRow)
             mSelHidden = False
             If user AndAlso (old(0) <> mCurRow OrElse old(1) <> mCurCol OrElse old(2) <> mEndRow OrElse old(3) <> mEndCol) Then
-                RaiseEvent SelChange(Me, New SelChangeEventArgs(SelTop, SelLeft, SelBottom, SelRight))
+                RaiseEvent SelChange(Me, New SelChangeEventArgs(SelTop))
             End If
             EnsureVisible(r, c)
         End Sub
@@ -451,8 +451,8 @@ Namespace FlexCell
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.Handled Then Return
-            Dim r = Math.Max(mCurRow, FixedRows), c = Math.Max(mCurCol, FixedCols)
-            Dim target As Point = Point.Empty, move = True
+            Dim r = Math.Max(If(e.Shift, mEndRow, mCurRow), FixedRows), c = Math.Max(If(e.Shift, mEndCol, mCurCol), FixedCols)
+            Dim move = True
             Select Case e.KeyCode
                 Case Keys.Up : r -= 1
                 Case Keys.Down, Keys.Enter : r += 1
@@ -527,7 +527,7 @@ Namespace FlexCell
             If mRowSel Then
                 Dim r1 = SelTop, r2 = Math.Min(SelBottom, Rows - 1)
                 If r2 < r1 Then Return
-                Dim e As New BeforeUserDeleteRowEventArgs(r1, r2)
+                Dim e As New BeforeUserDeleteRowEventArgs()
                 RaiseEvent BeforeUserDeleteRow(Me, e)
                 If Not e.Cancel Then DeleteRows(r1, r2)
             Else
@@ -575,7 +575,7 @@ Namespace FlexCell
                     If mCombo Is Nothing Then
                         mCombo = New System.Windows.Forms.ComboBox()
                         AddEditor(mCombo)
-                        AddHandler mCombo.SelectionChangeCommitted, Sub() If Not mFillingEditor AndAlso Not mCombo.DroppedDown Then CommitEdit()
+                        AddHandler mCombo.SelectionChangeCommitted, Sub() If Not mFillingEditor AndAlso MouseButtons <> MouseButtons.None Then BeginInvoke(New MethodInvoker(AddressOf CommitEdit))
                         AddHandler mCombo.DropDownClosed, Sub() If mEditor Is mCombo AndAlso mCombo.SelectedIndex >= 0 AndAlso mCombo.Text <> CellText(mEditRow, mEditCol) Then CommitEdit()
                         AddHandler mCombo.KeyPress, AddressOf Combo_KeyPress
                     End If

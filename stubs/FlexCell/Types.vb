@@ -64,11 +64,6 @@ Namespace FlexCell
                 Return r
             End Get
         End Property
-        Public ReadOnly Property Col As Integer
-            Get
-                Return c
-            End Get
-        End Property
         Private Function D() As CellData
             Return g.GetData(r, c, False)
         End Function
@@ -324,11 +319,6 @@ Namespace FlexCell
                 Return g.SelLeft
             End Get
         End Property
-        Public ReadOnly Property LastRow As Integer
-            Get
-                Return g.SelBottom
-            End Get
-        End Property
         Public Sub InsertRows()
             If g.SelTop < g.FixedRows OrElse g.SelTop >= g.Rows Then Return
             g.InsertRow(g.SelTop, g.SelBottom - g.SelTop + 1)
@@ -343,7 +333,6 @@ Namespace FlexCell
 
     ''' <summary>One keyed picture of Grid.Images.</summary>
     Public Class GridImageItem
-        Public Property Key As String
         Public Property Picture As System.Drawing.Image
     End Class
 
@@ -360,7 +349,7 @@ Namespace FlexCell
             End Get
         End Property
         Public Sub Add(img As System.Drawing.Image, key As String)
-            items(If(key, "")) = New GridImageItem With {.Key = If(key, ""), .Picture = img}
+            items(If(key, "")) = New GridImageItem With {.Picture = img}
             g.Changed()
         End Sub
         Public Sub Remove(key As String)
@@ -374,7 +363,7 @@ Namespace FlexCell
             Get
                 Dim it As GridImageItem = Nothing
                 If key IsNot Nothing AndAlso items.TryGetValue(key, it) Then Return it
-                Return New GridImageItem With {.Key = key}
+                Return New GridImageItem()
             End Get
         End Property
     End Class
