@@ -7,6 +7,8 @@ Imports System.Reflection
 ''' </summary>
 Public Module Ui
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The other modal windows LoggedIn met and closed, by type name.</summary>
+    Public ReadOnly Closed As New List(Of String)
     Private m_Replies As New Queue(Of MsgBoxResult)
     Private m_OnDialog As Action(Of Form)
     Private m_Failure As Exception
@@ -44,15 +46,12 @@ Public Module Ui
     ''' open, then leaves it through 退出. Returns the messages shown.
     ''' </summary>
     Public Function LoggedIn(user As String, password As String, body As Action(Of Form1), ParamArray replies() As MsgBoxResult) As List(Of String)
-        Dim login As New LoginForm1
-        login.Show()
-        login.txtDomain.Text = "localhost"
-        login.UsernameTextBox.Text = user
-        login.PasswordTextBox.Text = password
+        Dim login = LoginWindow(user, password)
+        Closed.Clear()
         Dim result = RunWith(Sub() login.OK.PerformClick(),
                              Sub(f)
                                  Dim main = TryCast(f, Form1)
-                                 If main Is Nothing Then f.Close() : Return
+                                 If main Is Nothing Then Closed.Add(f.GetType().Name) : f.Close() : Return
                                  Try
                                      body(main)
                                  Finally
@@ -61,6 +60,16 @@ Public Module Ui
                              End Sub, replies)
         If Not login.IsDisposed Then login.Dispose()
         Return result
+    End Function
+
+    ''' <summary>A login window on screen, filled in with the server box localhost.</summary>
+    Public Function LoginWindow(user As String, password As String) As LoginForm1
+        Dim login As New LoginForm1
+        login.Show()
+        login.txtDomain.Text = "localhost"
+        login.UsernameTextBox.Text = user
+        login.PasswordTextBox.Text = password
+        Return login
     End Function
 
     Private Sub m_Watch_Tick(sender As Object, e As EventArgs) Handles m_Watch.Tick
