@@ -6,7 +6,7 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 dotnet build tests/OBVANIA.Tests/OBVANIA.Tests.vbproj -nologo -v q
 bash db/mariadb.sh
-runner=$(ls -d ~/.nuget/packages/nunit.consolerunner/3.16.3/tools)
+runner="$(dotnet nuget locals global-packages --list | sed "s/^[^:]*: //")nunit.consolerunner/3.16.3/tools"
 out=tests/OBVANIA.Tests/bin/Debug/net48
 set +e
 timeout 1200 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner/nunit3-console.exe" "$out/OBVANIA.Tests.dll" --noresult --work="$out" "$@" | tee "$out/run.log"
