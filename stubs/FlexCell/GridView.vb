@@ -199,6 +199,7 @@ Namespace FlexCell
             While lastCol < Cols - 1 AndAlso ColLeft(lastCol) + GetColumn(lastCol).Width < vw
                 lastCol += 1
             End While
+            lastCol = Math.Min(lastCol, Cols - 1)
             Dim fr = Math.Min(FixedRows, Rows) - 1, fc = Math.Min(FixedCols, Cols) - 1
             DrawZone(g, mTopRow, lastRow, mLeftCol, lastCol, New Rectangle(fixedW, fixedH, vw - fixedW, vh - fixedH))
             DrawZone(g, mTopRow, lastRow, 0, fc, New Rectangle(0, fixedH, fixedW, vh - fixedH))
