@@ -25,17 +25,20 @@ Public Module Ui
 
     ''' <summary>As Run; onDialog gets each other modal window and must close it.</summary>
     Public Function RunWith(action As Action, onDialog As Action(Of Form), ParamArray replies() As MsgBoxResult) As List(Of String)
+        ' A run inside another (in a LoggedIn body) leaves the outer one's answers in force after it.
+        Dim outer = (m_Replies, m_OnDialog, m_Watch.Enabled)
         Messages.Clear()
         m_Replies = New Queue(Of MsgBoxResult)(replies)
-        m_OnDialog = onDialog
+        m_OnDialog = If(onDialog, outer.Item2)
         m_Failure = Nothing
         m_Watch.Start()
         Try
             action()
             Application.DoEvents()
         Finally
-            m_Watch.Stop()
-            m_OnDialog = Nothing
+            m_Watch.Enabled = outer.Item3
+            m_Replies = outer.Item1
+            m_OnDialog = outer.Item2
         End Try
         If m_Failure IsNot Nothing Then Throw New Exception("In a modal window: " & m_Failure.Message, m_Failure)
         Return Messages
