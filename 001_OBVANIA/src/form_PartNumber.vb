@@ -279,7 +279,8 @@ Public Class form_PartNumber
         tb_Descr.Text = ""
         combo_Unit.Text = ""
         num_Weight.Value = 0.0
-        combo_Supplier.Text = ""
+        ' The supplier box is a drop-down list: Text = "" leaves its selection, SelectedIndex clears it.
+        combo_Supplier.SelectedIndex = -1
         PictureBox1.BackgroundImage = Nothing
 
         Dim Name As String = ""
@@ -293,7 +294,8 @@ Public Class form_PartNumber
             tb_Descr.Text = Descr
             combo_Unit.Text = Unit
             num_Weight.Value = Weight
-            combo_Supplier.Text = SupplierID
+            ' The list holds "ID:Name" entries, so the stored ID selects the entry that starts with it.
+            combo_Supplier.SelectedIndex = combo_Supplier.FindString(SupplierID & ":")
 
             PictureBox1.BackgroundImage = GetImageFromBytes(Pic)
         End If
@@ -305,7 +307,7 @@ Public Class form_PartNumber
         tb_Descr.Text = ""
         combo_Unit.Text = "pcs"
         num_Weight.Value = 0.0
-        combo_Supplier.Text = ""
+        combo_Supplier.SelectedIndex = -1
         PictureBox1.BackgroundImage = Nothing
     End Sub
 
