@@ -56,7 +56,7 @@ Public Class form_UserManage
 
 
         '权限设置
-        Grid1.Range(0, 5, 0, 17).Merge()
+        Grid1.Range(0, 5, 0, 18).Merge()
         Grid1.Cell(0, 5).Text = "权限"
 
         ls = New String() {"禁止", "开启"}
