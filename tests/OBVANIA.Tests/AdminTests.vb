@@ -40,6 +40,10 @@ Public Class AdminTests
                     CollectionAssert.AreEqual({"输入属性存在错误！请见红色背景提示"}, Ui.Run(Sub() part.bt_Save.PerformClick()))
                     Assert.AreEqual(If(id = b, System.Drawing.Color.White, System.Drawing.Color.Red), part.combo_Supplier.BackColor, id)
                 Next
+                Assert.AreEqual(ERROR_CODE.SUCCESS, New CSupplier().DeleteItem(b)) ' deleted elsewhere: 刷新 shows it gone
+                CollectionAssert.Contains(Column(screen.Grid1, 2), b)
+                screen.bt_Refresh.PerformClick()
+                CollectionAssert.DoesNotContain(Column(screen.Grid1, 2), b)
             End Sub)
     End Sub
 
