@@ -2,8 +2,6 @@ Imports System.Reflection
 
 ''' <summary>Suppliers (供应商管理), accounts (用户管理) and the system log (系统记录), from the main window's menus.</summary>
 Public Class AdminTests
-    Private Shared ReadOnly OtherRights As String() = Enumerable.Repeat("禁止", 10).ToArray()
-
     <Test>
     Public Sub SuppliersAreAddedThroughTheDialogDeletedAndCheckedByPartNumber()
         Dim a = Unique("A"), b = Unique("B")
@@ -40,7 +38,8 @@ Public Class AdminTests
                     CollectionAssert.AreEqual({"输入属性存在错误！请见红色背景提示"}, Ui.Run(Sub() part.bt_Save.PerformClick()))
                     Assert.AreEqual(If(id = b, System.Drawing.Color.White, System.Drawing.Color.Red), part.combo_Supplier.BackColor, id)
                 Next
-                Assert.AreEqual(ERROR_CODE.SUCCESS, New CSupplier().DeleteItem(b)) ' deleted elsewhere: 刷新 shows it gone
+
+                Db.Scalar("DELETE FROM `供应商信息表` WHERE `供应商ID` = @p0", b) ' deleted elsewhere: 刷新 shows it gone
                 CollectionAssert.Contains(Column(screen.Grid1, 2), b)
                 screen.bt_Refresh.PerformClick()
                 CollectionAssert.DoesNotContain(Column(screen.Grid1, 2), b)
@@ -50,7 +49,18 @@ Public Class AdminTests
     <Test>
     Public Sub AccountAddedInTheGridLogsInWithItsRights()
         Dim name = Unique("u")
-        AddAccount(name, {"开启", "禁止", "禁止", "只读"}.Concat(OtherRights).ToArray())
+        Ui.LoggedIn("admin", "admin",
+            Sub(main)
+                main.用户管理ToolStripMenuItem.PerformClick()
+                Dim screen = main.MdiChildren.OfType(Of form_UserManage)().Single()
+                GoToCell(screen.Grid1, screen.Grid1.Rows, 2) ' the blank new-record row
+                ' 帐号, 密码, 员工ID, then the rights 登录 ... 财务管理: 只读 on 料号管理 only
+                For Each value In {name, "pw", "8", "开启", "禁止", "禁止", "只读"}.Concat(Enumerable.Repeat("禁止", 10))
+                    TypeIn(screen.Grid1, value)
+                    Press(screen.Grid1, Keys.Right)
+                Next
+                screen.btSave.PerformClick()
+            End Sub)
         Dim shown = Ui.LoggedIn(name, "pw",
             Sub(main)
                 StringAssert.EndsWith("用户:" & name, main.Text)
@@ -63,24 +73,26 @@ Public Class AdminTests
     <Test>
     Public Sub AccountsChangedOrDeletedInTheGridAreWrittenBySave()
         Dim name = Unique("u")
-        AddAccount(name, {"开启", "禁止", "禁止", "只读"}.Concat(OtherRights).ToArray())
+        Db.Account(name, "pw")
+        Dim password = Function() Db.Scalar("SELECT `密码` FROM `帐号表` WHERE `帐号` = @p0", name)
         Ui.LoggedIn("admin", "admin",
             Sub(main)
                 main.用户管理ToolStripMenuItem.PerformClick()
                 Dim screen = main.MdiChildren.OfType(Of form_UserManage)().Single()
                 GoToCell(screen.Grid1, RowOf(screen.Grid1, name), 3)
                 TypeIn(screen.Grid1, "pw2")
+                Assert.AreEqual("pw", password(), "written only by 保存")
                 screen.btSave.PerformClick()
-                Assert.AreEqual("pw2", Password(name))
+                Assert.AreEqual("pw2", password())
 
                 GoToCell(screen.Grid1, RowOf(screen.Grid1, name), 2)
                 CollectionAssert.AreEqual({"确定要删除该行数据？"}, Ui.Run(Sub() Press(screen.Grid1, Keys.Delete), MsgBoxResult.Cancel))
                 CollectionAssert.Contains(Column(screen.Grid1, 2), name)
                 Ui.Run(Sub() Press(screen.Grid1, Keys.Delete), MsgBoxResult.Ok)
                 CollectionAssert.DoesNotContain(Column(screen.Grid1, 2), name)
-                Assert.AreEqual("pw2", Password(name), "written only by 保存")
+                Assert.AreEqual("pw2", password(), "deleted only by 保存")
                 screen.btSave.PerformClick()
-                Assert.IsNull(Password(name))
+                Assert.IsNull(password())
             End Sub)
     End Sub
 
@@ -93,21 +105,22 @@ Public Class AdminTests
             Sub(main)
                 main.系统记录ToolStripMenuItem.PerformClick()
                 Dim screen = main.MdiChildren.OfType(Of Form_SysLog)().Single()
-                Dim rows = Function() Enumerable.Range(1, screen.Grid1.Rows - 1).Select(Function(r) Enumerable.Range(1, 7).Select(Function(c) screen.Grid1.Cell(r, c).Text).ToArray()).ToList()
+                ' 序号, 日期, 时间, 操作对象, 操作内容, 帐号 of each listed row
+                Dim rows = Function() Enumerable.Range(1, screen.Grid1.Rows - 1).Select(Function(r) Enumerable.Range(1, 6).Select(Function(c) screen.Grid1.Cell(r, c).Text).ToArray()).ToList()
                 For Each what In {"登入", "退出"}
                     Assert.That(rows().Any(Function(x) x(1) = Now.ToString("yyyy-MM-dd") AndAlso x(2) >= since AndAlso x(3) = "系统" AndAlso x(4) = what AndAlso x(5) = "admin"), what)
                 Next
-                Assert.AreEqual(ERROR_CODE.SUCCESS, New CSupplier().DeleteItem(marker))
+                Assert.AreEqual(ERROR_CODE.SUCCESS, New CSupplier().DeleteItem(marker)) ' a logged write
                 Assert.That(Not rows().Any(Function(x) x(4).Contains(marker)))
                 screen.btRefresh.PerformClick()
-                Assert.That(rows().Any(Function(x) x(3) = "供应商信息表" AndAlso x(4).Contains(marker)))
+                Assert.That(rows().Any(Function(x) x(3) = "供应商信息表" AndAlso x(4).Contains(marker) AndAlso x(5) = "admin"))
             End Sub)
     End Sub
 
     <Test>
     Public Sub AccountWithoutLogReadIsRefusedTheLog()
         Dim name = Unique("u")
-        AddAccount(name, {"开启", "禁止", "禁止", "只读"}.Concat(OtherRights).ToArray())
+        Db.Account(name, "pw", rights:="料号管理=只读")
         Dim shown = Ui.LoggedIn(name, "pw",
             Sub(main)
                 Assert.IsFalse(main.系统记录ToolStripMenuItem.Enabled)
@@ -118,7 +131,7 @@ Public Class AdminTests
         CollectionAssert.AreEqual({"权限不足，请联系管理员!"}, shown)
     End Sub
 
-    ' ---- helpers: the keyboard on a grid, and an account made through 用户管理 ----
+    ' ---- helpers: names, grid columns and the keyboard on a grid ----
 
     Private Shared Function Unique(prefix As String) As String
         Return prefix & "8" & Guid.NewGuid().ToString("N").Substring(0, 10)
@@ -156,26 +169,4 @@ Public Class AdminTests
         If TypeOf editor Is ComboBox Then DirectCast(editor, ComboBox).SelectedItem = text Else editor.Text = text
         grid.EndCurrentEdit()
     End Sub
-
-    ''' <summary>Adds an account (password pw, 员工ID 8) in 用户管理's blank new-record row and saves it; rights from 登录 to 财务管理.</summary>
-    Private Shared Sub AddAccount(name As String, rights As String())
-        Ui.LoggedIn("admin", "admin",
-            Sub(main)
-                main.用户管理ToolStripMenuItem.PerformClick()
-                Dim grid = main.MdiChildren.OfType(Of form_UserManage)().Single().Grid1
-                GoToCell(grid, grid.Rows, 2)
-                For Each value In {name, "pw", "8"}.Concat(rights)
-                    TypeIn(grid, value)
-                    Press(grid, Keys.Right)
-                Next
-                main.MdiChildren.OfType(Of form_UserManage)().Single().btSave.PerformClick()
-                Assert.AreEqual("pw", Password(name), "account " & name & " saved")
-            End Sub)
-    End Sub
-
-    ''' <summary>The stored password of an account, Nothing when there is none (read through CAccountManage).</summary>
-    Private Shared Function Password(name As String) As String
-        Dim pwd As String = Nothing, id As Integer, rights(13) As String
-        Return If(New CAccountManage().QueryItem(name, pwd, id, rights) = ERROR_CODE.SUCCESS, pwd, Nothing)
-    End Function
 End Class
