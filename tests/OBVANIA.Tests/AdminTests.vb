@@ -53,6 +53,8 @@ Public Class AdminTests
             Sub(main)
                 main.用户管理ToolStripMenuItem.PerformClick()
                 Dim screen = main.MdiChildren.OfType(Of form_UserManage)().Single()
+                Dim g = screen.Grid1 ' two header rows (权限 over the rights), then the accounts
+                CollectionAssert.AreEqual({"2", "权限", "登录", "admin"}, {g.FixedRows.ToString(), g.Cell(0, 5).Text, g.Cell(1, 5).Text, g.Cell(2, 2).Text})
                 GoToCell(screen.Grid1, screen.Grid1.Rows, 2) ' the blank new-record row
                 ' 帐号, 密码, 员工ID, then the rights 登录 ... 财务管理: 只读 on 料号管理 only
                 For Each value In {name, "pw", "8", "开启", "禁止", "禁止", "只读"}.Concat(Enumerable.Repeat("禁止", 10))
