@@ -449,6 +449,11 @@ Namespace FlexCell
             Return MyBase.IsInputKey(keyData)
         End Function
 
+        ' A typed character opens the editor; it is not a mnemonic of the form's menus.
+        Protected Overrides Function IsInputChar(charCode As Char) As Boolean
+            Return Not Char.IsControl(charCode) OrElse MyBase.IsInputChar(charCode)
+        End Function
+
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.Handled Then Return
