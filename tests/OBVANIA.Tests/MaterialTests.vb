@@ -3,30 +3,46 @@ Public Class MaterialTests
     Private Const Store As String = "大岭山"
     Private Const LocTable As String = "库位表_大岭山"
 
+    ' The parts and locations a test made, removed with their movements after it.
+    Private ReadOnly m_Parts As New List(Of String), m_Locations As New List(Of String)
+
+    <TearDown>
+    Public Sub RemoveTestData()
+        For Each pn In m_Parts
+            Db.Scalar("DELETE FROM `原料库存表` WHERE `料号PN` = @p0", pn)
+            Db.Scalar("DELETE FROM `料号表` WHERE `料号PN` = @p0", pn)
+        Next
+        For Each location In m_Locations
+            Db.Scalar("DELETE FROM `" & LocTable & "` WHERE `库位` = @p0", location)
+        Next
+        m_Parts.Clear()
+        m_Locations.Clear()
+    End Sub
+
     Private Shared Function Unique() As String
         Return Guid.NewGuid().ToString("N").Substring(0, 10).ToUpper()
     End Function
 
-    ''' <summary>A new part in 料号表, made through CPartNumber (while logged in).</summary>
-    Private Shared Function NewPart(Optional pn As String = Nothing, Optional picture As Byte() = Nothing) As String
+    ''' <summary>A new part in 料号表 (with a picture when given).</summary>
+    Private Function NewPart(Optional pn As String = Nothing, Optional picture As Byte() = Nothing) As String
         pn = If(pn, "T6-" & Unique())
-        Dim p As New CPartNumber
-        Dim result = If(picture Is Nothing, p.AddItem(pn, "名称" & pn, "规格" & pn, "pcs", 1.5, "01"), p.AddItem(pn, "名称" & pn, "规格" & pn, "pcs", 1.5, picture, "01"))
-        Assert.AreEqual(ERROR_CODE.SUCCESS, result)
+        m_Parts.Add(pn)
+        Db.Scalar("INSERT INTO `料号表` (`料号PN`, `物料名称`, `规格描述`, `单位`, `单重`, `图片`, `供应商ID`) VALUES (@p0, @p1, @p2, 'pcs', 1.5, @p3, '01')",
+                  pn, "名称" & pn, "规格" & pn, If(picture, New Byte() {}))
         Return pn
     End Function
 
-    ''' <summary>A new location of 大岭山, made through CStoreLocation (while logged in).</summary>
-    Private Shared Function NewLocation() As String
+    ''' <summary>A new location of 大岭山.</summary>
+    Private Function NewLocation() As String
         Dim loc = "L6-" & Unique()
-        Assert.AreEqual(ERROR_CODE.SUCCESS, New CStoreLocation With {.TABLE_NAME = LocTable}.AddItem(loc))
+        m_Locations.Add(loc)
+        Db.Scalar("INSERT INTO `" & LocTable & "` (`库位`) VALUES (@p0)", loc)
         Return loc
     End Function
 
-    Private Shared Function Rows(sql As String) As DataTable
-        Dim t As New DataTable
-        Assert.That(SQL_Query(COL_RIGHTS.原料库存管理, sql, t), sql)
-        Return t
+    ''' <summary>The movements of a part in 原料库存表, one "入库出库/数量/操作员ID/仓库/库位/库位库存" per row.</summary>
+    Private Shared Function Movements(pn As String) As String
+        Return CStr(Db.Scalar("SELECT IFNULL(GROUP_CONCAT(CONCAT_WS('/', `入库出库`, `数量`, `操作员ID`, `仓库`, `库位`, `库位库存`) ORDER BY `序号`), '') FROM `原料库存表` WHERE `料号PN` = @p0", pn))
     End Function
 
     Private Shared Function Child(Of T As Form)(main As Form1) As T
@@ -100,10 +116,8 @@ Public Class MaterialTests
                 StringAssert.StartsWith("总条数: ", f.lbl_QueryInfo.Text)
                 StringAssert.Contains("出库," & pn & ",PO-" & pn & ",4," & Store & "," & loc, CStr(f.lstb_Log.Items(f.lstb_Log.Items.Count - 1)))
                 Book(main, True, pn, loc, 12)
-                Dim t = Rows("SELECT `入库出库`,`数量`,`操作员ID`,`仓库`,`库位`,`库位库存` FROM `原料库存表` WHERE `料号PN`='" & pn & "' ORDER BY `序号`")
-                Assert.AreEqual({False, False, True}, t.Rows.Cast(Of DataRow).Select(Function(r) CBool(r(0))).ToArray())
-                Assert.AreEqual({10, 15, 11}, t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r(5))).ToArray())
-                Assert.AreEqual({"admin", Store, loc}, {t.Rows(2)(2), t.Rows(2)(3), t.Rows(2)(4)})
+                Dim at = "/admin/" & Store & "/" & loc & "/"
+                Assert.AreEqual("0/10" & at & "10,0/5" & at & "15,1/4" & at & "11", Movements(pn))
             End Sub)
         CollectionAssert.AreEqual({"当前库位库存量不足，出库失败！！"}, shown)
     End Sub
@@ -120,7 +134,7 @@ Public Class MaterialTests
                 Assert.AreEqual({Drawing.Color.Red, Drawing.Color.Red, Drawing.Color.Red, Drawing.Color.Red}, {f.tb_PartNumber.BackColor, f.num_Count.BackColor, f.combo_StoreName.BackColor, f.combo_StoreLoc.BackColor})
                 Book(main, False, unknown, NewLocation(), 3)
                 Assert.AreEqual({Drawing.Color.Red, Drawing.Color.White}, {f.tb_PartNumber.BackColor, f.num_Count.BackColor})
-                Assert.AreEqual(0, Rows("SELECT * FROM `原料库存表` WHERE `料号PN`='" & unknown & "'").Rows.Count)
+                Assert.AreEqual("", Movements(unknown))
             End Sub)
         CollectionAssert.AreEqual({"未选择仓库", "物料属性存在错误！请见红色背景提示", "当前料号不存在: " & unknown}, shown)
     End Sub
@@ -179,7 +193,7 @@ Public Class MaterialTests
                 Press(g, Keys.Delete)
                 m.btSave.PerformClick()
                 CollectionAssert.DoesNotContain(f.combo_StoreLoc.Items, loc2)
-                Assert.AreEqual(0, Rows("SELECT * FROM `" & LocTable & "` WHERE `库位` LIKE '" & loc & "%'").Rows.Count)
+                Assert.AreEqual(0L, Db.Scalar("SELECT COUNT(*) FROM `" & LocTable & "` WHERE `库位` LIKE @p0", loc & "%"))
             End Sub, MsgBoxResult.Cancel, MsgBoxResult.Ok)
         CollectionAssert.AreEqual({"确定要删除该行数据？", "确定要删除该行数据？"}, shown)
     End Sub
