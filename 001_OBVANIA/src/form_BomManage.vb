@@ -153,11 +153,11 @@ Public Class form_BomManage
             For SQLi = 0 To m_Table.Rows.Count - 1
                 GridRow = SQLi + 1
                 Grid1.Cell(GridRow, 0).Text = GridRow
-                Dim SQLj As Integer = 0
+                Dim SQLj As Integer = 1
                 For GridCols = 0 To COLS.max - 1
                     ' Only stored columns take a DataTable field, so SQLj advances separately from
-                    ' the grid column. Example: grid column 2 (料号PN) reads field 1, and grid
-                    ' column 6 (用量) reads field 2.
+                    ' the grid column; field 0 is the table's 序号 key. Example: grid column 2
+                    ' (料号PN) reads field 2, and grid column 6 (用量) reads field 3.
                     If m_COLS_NAME(GridCols, 1) = "1" Then  '查询表格中数据
                         Try
 
@@ -711,8 +711,8 @@ Public Class form_BomManage
 
 
     ''' <summary>
-    ''' Sets the label but not m_CurrentBomPN or the BOM path. The context save menus take the table
-    ''' name from tbBomPN.Text.
+    ''' Sets the label and m_CurrentBomPN (the context save menus check that part number) but not
+    ''' the BOM path. The context save menus take the table name from tbBomPN.Text.
     ''' </summary>
     Private Function OpenBomContext(ByVal bomName As String) As Boolean
         '查询该料号是否存在
@@ -727,8 +727,8 @@ Public Class form_BomManage
             Return False
         End If
 
-        '检查BOM是否存在
-        If Not CheckBomExist(bomName, bExist) Then
+        '检查BOM是否存在: the bom_<PN>_context table that is read below
+        If Not CheckBomExist(bomName & "_context", bExist) Then
             MsgBox("无法查询输入料号对应的BOM是否存在，请检查网络连接!")
             Return False
         End If
@@ -752,6 +752,7 @@ Public Class form_BomManage
         End If
 
         '设置当前料号
+        m_CurrentBomPN = bomName
         lbl_CurrentPN.Text = "当前料表料号:" & bomName
 
         ' The table must have an `ID` column. Rows come back in ID order so the grid keeps the
