@@ -43,7 +43,6 @@ Public Class BomTests
                                           Parts("TOP", "R1", "C1")
                                           Dim f = OpenBoms(main)
                                           Query(f, Pn("TOP"))
-                                          f.chk_ShowPnImage.Checked = True
                                           Dim g = f.Grid1
                                           TypeInto(g, 1, form_BomManage.COLS.料号PN, Pn("R1").ToLower())
                                           TypeInto(g, 1, form_BomManage.COLS.用量, "4")
@@ -296,14 +295,13 @@ Public Class BomTests
 
     <OneTimeTearDown>
     Public Sub RemoveThisRunsData()
-        s_Tag = RunTag
-        Ui.LoggedIn("admin", "admin", Sub(main)
-                                          For Each t In Sql("SHOW TABLES LIKE 'bom\_" & RunTag & "%'")
-                                              Exec("DROP TABLE `" & t & "`")
-                                          Next
-                                          Exec("DELETE FROM 料号表 WHERE 料号PN LIKE '" & RunTag & "%'")
-                                          Exec("DELETE FROM 原料库存表 WHERE 料号PN LIKE '" & RunTag & "%'")
-                                      End Sub)
+        Dim tables = Convert.ToString(Db.Scalar("SELECT GROUP_CONCAT(CONCAT('`', table_name, '`')) FROM information_schema.tables WHERE table_schema = 'uts_DMS' AND table_name LIKE @p0", "bom\_" & RunTag & "%"))
+        If tables <> "" Then Db.Scalar("DROP TABLE " & tables)
+        Db.Scalar("DELETE FROM 料号表 WHERE 料号PN LIKE @p0", RunTag & "%")
+        Db.Scalar("DELETE FROM 原料库存表 WHERE 料号PN LIKE @p0", RunTag & "%")
+        For Each exported In IO.Directory.GetFiles(IO.Path.GetTempPath(), RunTag & "*.xls")
+            IO.File.Delete(exported)
+        Next
     End Sub
 
     ''' <summary>Parts named Pn(name): 物料名称 名name, 规格描述 规格name (R1 also "tag 10K 0603"), unit 个, 单重 0.5 for R1 and 0.25 otherwise; R1 has a picture.</summary>
@@ -325,7 +323,7 @@ Public Class BomTests
     End Sub
 
     Private Shared Sub Exec(text As String)
-        Assert.IsTrue(SQL_ExeCommand(RIGHTS.READ_WRITE, text), text)
+        Db.Scalar(text)
     End Sub
 
     ''' <summary>Each result row as its fields joined by "|".</summary>
