@@ -150,7 +150,6 @@ Public Class BomTests
                                           SetCells(g, 1, "10K", "R1,R2", "R0603", "2", "1", "SMT", Pn("R1"))
                                           SetCells(g, 2, "100nF", "C1", "C0603", "3", "", "DIP", Pn("C1"))
                                           f.更新物料信息ToolStripMenuItem.PerformClick()
-                                          Dim before = Now.AddSeconds(-1)
                                           CollectionAssert.AreEqual({"保存料表:" & Pn("TOP") & "成功"}, Ui.Run(Sub() f.保存至数据库ToolStripMenuItem.PerformClick()))
                                           CollectionAssert.AreEqual({"10K|R1,R2|R0603|2|1|SMT|" & Pn("R1"), "100nF|C1|C0603|3||DIP|" & Pn("C1")},
                                                                     Sql("SELECT 注释,使用位置,型号,用量,校验,工艺流程,料号PN FROM `bom_" & Pn("TOP") & "_context` ORDER BY ID"))
