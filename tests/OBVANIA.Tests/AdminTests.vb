@@ -151,11 +151,6 @@ Public Class AdminTests
         Return row
     End Function
 
-    ''' <summary>A key pressed on a control, as the keyboard raises it.</summary>
-    Private Shared Sub Press(c As Control, key As Keys)
-        c.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(key)})
-    End Sub
-
     ''' <summary>Moves the current cell with the keyboard: Ctrl+Home, Home, then Down and Right.</summary>
     Private Shared Sub GoToCell(grid As FlexCell.Grid, row As Integer, col As Integer)
         Press(grid, Keys.Control Or Keys.Home) : Press(grid, Keys.Home)

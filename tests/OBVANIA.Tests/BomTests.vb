@@ -104,7 +104,7 @@ Public Class BomTests
                                           f.btOpenBack.PerformClick()
                                           Assert.AreEqual(Pn("R1") & "|" & Pn("SUB"), GridRow(f.Grid1, 1, 2) & "|" & GridRow(f.Grid1, 2, 2))
                                           Assert.AreEqual(Pn("TOP"), f.lblBomPath.Text)
-                                          CollectionAssert.AreEqual({"保存为Excel成功：" & file}, Ui.RunWith(Sub() f.bt_Export.PerformClick(), Sub(d) SaveAs(d, file)))
+                                          CollectionAssert.AreEqual({"保存为Excel成功：" & file}, Ui.RunWith(Sub() f.bt_Export.PerformClick(), Sub(d) ChooseFile(d, file)))
                                           StringAssert.Contains(Pn("SUB"), IO.File.ReadAllText(file))
                                           ' 删除 asks first; OK drops the table.
                                           Dim shown = Ui.Run(Sub() f.btDelete.PerformClick(), MsgBoxResult.Ok, MsgBoxResult.Ok)
@@ -159,7 +159,7 @@ Public Class BomTests
                                           CollectionAssert.AreEqual({"保存料表:" & Pn("TOP") & "成功"}, Ui.Run(Sub() f.保存至数据库BOM表ToolStripMenuItem.PerformClick()))
                                           CollectionAssert.AreEqual({"R1,R2|2|SMT|" & Pn("R1"), "C1|3|DIP|" & Pn("C1")},
                                                                     Sql("SELECT 使用位置,用量,工艺流程,料号PN FROM `bom_" & Pn("TOP") & "` ORDER BY 序号"))
-                                          CollectionAssert.AreEqual({"导出BOM至" & file & "完成！"}, Ui.RunWith(Sub() f.导出ToolStripMenuItem.PerformClick(), Sub(d) SaveAs(d, file)))
+                                          CollectionAssert.AreEqual({"导出BOM至" & file & "完成！"}, Ui.RunWith(Sub() f.导出ToolStripMenuItem.PerformClick(), Sub(d) ChooseFile(d, file)))
                                           ' 2 x 0.5 + 3 x 0.25 = 1.75 on the first total row.
                                           Dim text = IO.File.ReadAllText(file)
                                           StringAssert.Contains(Pn("C1"), text)
@@ -185,7 +185,7 @@ Public Class BomTests
                                           Assert.AreEqual(Pn("C1") & "|10|5|-5|10|", GridRow(q, 2, 1, 5, 6, 7, 8, 9))
                                           Assert.AreEqual(Pn("SUB") & "|10|0|-10", GridRow(q, 3, 1, 5, 6, 7))
                                           Assert.AreEqual(4, q.Rows)
-                                          CollectionAssert.AreEqual({"保存为Excel成功：" & file}, Ui.RunWith(Sub() f.bt_ExportResult.PerformClick(), Sub(d) SaveAs(d, file)))
+                                          CollectionAssert.AreEqual({"保存为Excel成功：" & file}, Ui.RunWith(Sub() f.bt_ExportResult.PerformClick(), Sub(d) ChooseFile(d, file)))
                                           StringAssert.Contains(Pn("R1"), IO.File.ReadAllText(file))
                                       End Sub)
     End Sub
@@ -383,16 +383,6 @@ Public Class BomTests
         Return String.Join("|", cols.Select(Function(c) g.Cell(r, c).Text))
     End Function
 
-    ''' <summary>Raises a control's own event the way a user action would (OnKeyDown, OnMouseClick, ...).</summary>
-    Private Shared Sub Raise(c As Control, method As String, e As EventArgs)
-        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Sub Press(c As Control, key As Keys)
-        Raise(c, "OnKeyDown", New KeyEventArgs(key))
-    End Sub
-
     ''' <summary>Types text into a cell and presses Enter, as a user would.</summary>
     Private Shared Sub TypeInto(g As Grid, r As Integer, c As Integer, text As String)
         g.Cell(r, c).SetFocus()
@@ -408,13 +398,6 @@ Public Class BomTests
         Dim editor = g.Controls.OfType(Of System.Windows.Forms.ComboBox)().Single(Function(t) t.Visible)
         editor.SelectedIndex = editor.FindStringExact(text)
         Press(editor, Keys.Enter)
-    End Sub
-
-    ''' <summary>Types a path into Mono's save dialog and presses its Save button.</summary>
-    Private Shared Sub SaveAs(d As Form, path As String)
-        Dim kids = d.Controls.Cast(Of Control)().ToList()
-        kids.OfType(Of System.Windows.Forms.ComboBox)().Single(Function(c) c.GetType() Is GetType(System.Windows.Forms.ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-        kids.OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
     End Sub
 
     Private Shared Function PngBytes() As Byte()

@@ -63,12 +63,6 @@ Public Class MaterialTests
         Return f
     End Function
 
-    ''' <summary>A user's key press on a control (a grid or its cell editor).</summary>
-    Private Shared Sub Press(c As Control, key As Keys)
-        Dim m = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        m.Invoke(c, {New KeyEventArgs(key)})
-    End Sub
-
     ''' <summary>Types text into the grid's current cell and presses Enter.</summary>
     Private Shared Sub TypeIn(g As FlexCell.Grid, text As String)
         Dim m = GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -94,11 +88,7 @@ Public Class MaterialTests
     Private Shared Function ExportWith(button As Button) As String
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "obvania6-" & Unique() & ".xls")
         Dim shown = Ui.RunWith(Sub() button.PerformClick(),
-            Sub(d)
-                Dim label = d.Controls.OfType(Of Label)().Single(Function(l) l.Text = "File name:")
-                d.Controls.OfType(Of ComboBox)().Single(Function(c) c.Top = label.Top).Text = path
-                d.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
-            End Sub)
+            Sub(d) ChooseFile(d, path))
         CollectionAssert.AreEqual({"保存为Excel成功：" & path}, shown)
         Dim text = IO.File.ReadAllText(path)
         IO.File.Delete(path)

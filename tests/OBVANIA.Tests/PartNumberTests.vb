@@ -43,11 +43,6 @@ Public Class PartNumberTests
         f.combo_Supplier.SelectedIndex = f.combo_Supplier.FindString(supplier & ":")
     End Sub
 
-    ''' <summary>Raises a Control's protected On... method, as the windowing system does on user input.</summary>
-    Private Shared Sub Raise(c As Control, method As String, e As EventArgs)
-        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-    End Sub
-
     ''' <summary>A left click (or double click) in grid cell (row, col).</summary>
     Private Shared Sub ClickCell(g As FlexCell.Grid, row As Integer, col As Integer, Optional clicks As Integer = 1)
         Dim x = 3
@@ -177,18 +172,6 @@ Public Class PartNumberTests
         Finally
             IO.File.Delete(file)
         End Try
-    End Sub
-
-    ''' <summary>Types the file name into Mono's open-file dialog and presses its Open button.</summary>
-    Private Shared Sub ChooseFile(dialog As Form, file As String)
-        Dim all As New List(Of Control)
-        Dim walk As Action(Of Control) = Sub(c)
-                                             all.Add(c)
-                                             For Each child As Control In c.Controls : walk(child) : Next
-                                         End Sub
-        walk(dialog)
-        all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-        all.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
     End Sub
 
     <Test>

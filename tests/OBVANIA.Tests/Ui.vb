@@ -75,6 +75,29 @@ Public Module Ui
         Return login
     End Function
 
+    ''' <summary>Raises a control's protected On... method, as the windowing system does on user input.</summary>
+    Public Sub Raise(c As Control, method As String, e As EventArgs)
+        GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A user's key press on a control (a grid or its cell editor).</summary>
+    Public Sub Press(c As Control, key As Keys)
+        Raise(c, "OnKeyDown", New KeyEventArgs(key))
+    End Sub
+
+    ''' <summary>Types path into Mono's file dialog (its file name box) and presses its Save or Open button.</summary>
+    Public Sub ChooseFile(dialog As Form, path As String)
+        Dim all As New List(Of Control)
+        Dim walk As Action(Of Control) = Sub(c)
+                                             all.Add(c)
+                                             For Each child As Control In c.Controls : walk(child) : Next
+                                         End Sub
+        walk(dialog)
+        all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+        all.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+    End Sub
+
     Private Sub m_Watch_Tick(sender As Object, e As EventArgs) Handles m_Watch.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If Not f.Visible OrElse Not f.Modal OrElse m_Seen.Contains(f) Then Continue For
