@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Drawing
 Imports DevCols = OBVANIA.Form_FinancialRecords_Development.COLS
 
@@ -57,11 +56,6 @@ Public Class FinanceTests
                               "` WHERE `单据编号` LIKE @p0", m_Tag & "%"))
     End Function
 
-    ''' <summary>A user's key press on the grid or its cell editor.</summary>
-    Private Shared Sub Press(c As Control, key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(key)})
-    End Sub
-
     '---- 1. Entry: the grid and its buttons -------------------------------------------------------
 
     <Test>
@@ -106,7 +100,7 @@ Public Class FinanceTests
                         g.Cell(2, DevCols.收支子类别).Text = "旧"
                         Press(g, Keys.Down) : Press(g, Keys.Down)
                         For i = 2 To DevCols.收支类别 : Press(g, Keys.Right) : Next
-                        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyPressEventArgs(category(0))})
+                        Ui.Raise(g, "OnKeyPress", New KeyPressEventArgs(category(0)))
                         Dim editor = g.Controls.OfType(Of System.Windows.Forms.ComboBox)().Single(Function(c) c.Visible)
                         editor.Text = category
                         Press(editor, Keys.Tab)
@@ -194,13 +188,7 @@ Public Class FinanceTests
                 query.PerformClick()
                 Dim row = Enumerable.Range(1, g.Rows - 1).Single(Function(r) g.Cell(r, DevCols.单据编号 + 1).Text = m_Tag)
                 Assert.AreEqual({"12.5", "99.5", "admin"}, {g.Cell(row, DevCols.收入 + 1).Text, g.Cell(row, DevCols.余额 + 1).Text, g.Cell(row, g.Cols - 1).Text})
-                Dim shown = Ui.RunWith(Sub() export.PerformClick(),
-                    Sub(d)
-                        Dim label = d.Controls.OfType(Of Label)().Single(Function(l) l.Text = "File name:")
-                        d.Controls.OfType(Of System.Windows.Forms.ComboBox)().Single(Function(c) c.Top = label.Top).Text = path
-                        d.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Save").PerformClick()
-                    End Sub)
-                CollectionAssert.AreEqual({"导出为Excel OK！"}, shown)
+                CollectionAssert.AreEqual({"导出为Excel OK！"}, Ui.RunWith(Sub() export.PerformClick(), Sub(d) Ui.ChooseFile(d, path)))
             End Sub)
         Dim text = IO.File.ReadAllText(path)
         IO.File.Delete(path)
