@@ -650,6 +650,7 @@ Namespace FlexCell
                     CancelEdit() : e.Handled = True
                 Case Keys.Enter, Keys.Tab
                     If sender Is mCombo AndAlso mCombo.DroppedDown Then mCombo.DroppedDown = False
+                    If sender Is mDate Then mDateTouched = True ' Enter takes the date shown, today's in a blank cell
                     Dim r = mEditRow, c = mEditCol
                     CommitEdit()
                     If e.KeyCode = Keys.Tab Then GoToCell(r, Math.Min(c + 1, Cols - 1), True) Else GoToCell(Math.Min(r + 1, TotalRows - 1), c, True)
