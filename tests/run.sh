@@ -8,8 +8,10 @@ dotnet build tests/OBVANIA.Tests/OBVANIA.Tests.vbproj -nologo -v q
 bash db/mariadb.sh
 runner="$(dotnet nuget locals global-packages --list | sed "s/^[^:]*: //")nunit.consolerunner/3.16.3/tools"
 out=tests/OBVANIA.Tests/bin/Debug/net48
+# Mono keeps its file dialog's state and the program's settings under HOME: each run starts from none.
+home=$(mktemp -d)
 set +e
-timeout 1200 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner/nunit3-console.exe" "$out/OBVANIA.Tests.dll" --noresult --work="$out" "$@" | tee "$out/run.log"
+HOME="$home" timeout 1200 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner/nunit3-console.exe" "$out/OBVANIA.Tests.dll" --noresult --work="$out" "$@" | tee "$out/run.log"
 status=${PIPESTATUS[0]}
 set -e
 summary=$(grep -m1 "Test Count:" "$out/run.log" || true)

@@ -95,6 +95,9 @@ Public Module Ui
                                          End Sub
         walk(dialog)
         all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+        ' Mono's dialog rewrites ~/.recently-used in place and leaves a broken file when the list
+        ' shrinks (its files deleted), then throws on the next save: it starts from no list.
+        IO.File.Delete(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".recently-used"))
         all.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
     End Sub
 
@@ -116,7 +119,7 @@ Public Module Ui
                                                         handler(f)
                                                     Catch ex As Exception
                                                         m_Failure = ex
-                                                        If f.Visible Then f.Close()
+                                                        If f.Visible Then f.DialogResult = DialogResult.Cancel
                                                     End Try
                                                 End Sub))
             End If
