@@ -151,14 +151,6 @@ Public Class AdminTests
         Return row
     End Function
 
-    ''' <summary>Moves the current cell with the keyboard: Ctrl+Home, Home, then Down and Right.</summary>
-    Private Shared Sub GoToCell(grid As FlexCell.Grid, row As Integer, col As Integer)
-        Press(grid, Keys.Control Or Keys.Home) : Press(grid, Keys.Home)
-        For i = grid.FixedRows + 1 To row : Press(grid, Keys.Down) : Next
-        For i = grid.FixedCols + 1 To col : Press(grid, Keys.Right) : Next
-        Assert.AreEqual(row, grid.Selection.FirstRow, "current row")
-    End Sub
-
     ''' <summary>Types into the current cell: a key opens its editor, the text is typed or picked from the list, the edit is committed.</summary>
     Private Shared Sub TypeIn(grid As FlexCell.Grid, text As String)
         grid.GetType().GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {New KeyPressEventArgs(text(0))})

@@ -72,14 +72,6 @@ Public Class MaterialTests
         Press(editor, Keys.Enter)
     End Sub
 
-    ''' <summary>Moves the grid's current cell to (row, col) with the arrow keys.</summary>
-    Private Shared Sub MoveTo(g As FlexCell.Grid, row As Integer, col As Integer)
-        Press(g, Keys.Home Or Keys.Control)
-        Press(g, Keys.Home)
-        For i = 2 To row : Press(g, Keys.Down) : Next
-        For i = 2 To col : Press(g, Keys.Right) : Next
-    End Sub
-
     Private Shared Function GridRowOf(g As FlexCell.Grid, col As Integer, text As String) As Integer
         Return Enumerable.Range(1, g.Rows - 1).Single(Function(r) g.Cell(r, col).Text = text)
     End Function
@@ -172,12 +164,12 @@ Public Class MaterialTests
                 TypeIn(g, loc)
                 m.btSave.PerformClick()
                 CollectionAssert.Contains(f.combo_StoreLoc.Items, loc)
-                MoveTo(g, GridRowOf(g, 2, loc), 2)
+                GoToCell(g, GridRowOf(g, 2, loc), 2)
                 TypeIn(g, loc2)
                 m.btSave.PerformClick()
                 CollectionAssert.Contains(f.combo_StoreLoc.Items, loc2)
                 CollectionAssert.DoesNotContain(f.combo_StoreLoc.Items, loc)
-                MoveTo(g, GridRowOf(g, 2, loc2), 2)
+                GoToCell(g, GridRowOf(g, 2, loc2), 2)
                 Press(g, Keys.Delete)
                 GridRowOf(g, 2, loc2)
                 Press(g, Keys.Delete)
@@ -207,7 +199,7 @@ Public Class MaterialTests
                 CollectionAssert.AreEquivalent({loc, loc2}, g.Cell(1, 6).Text.Split(","c))
                 Assert.AreEqual("0", g.Cell(2, 4).Text)
                 Assert.AreEqual("查询完成: 共" & (g.Rows - 1) & "条, 成功2条", q.lbl_Result.Text)
-                MoveTo(g, 2, 1)
+                GoToCell(g, 2, 1)
                 q.bt_Delete.PerformClick()
                 Assert.AreEqual("", g.Cell(2, 1).Text)
                 Dim file = ExportWith(q.btn_SaveAs)

@@ -86,6 +86,14 @@ Public Module Ui
         Raise(c, "OnKeyDown", New KeyEventArgs(key))
     End Sub
 
+    ''' <summary>Moves the current cell with the keyboard: Ctrl+Home, Home, then Down and Right.</summary>
+    Public Sub GoToCell(grid As FlexCell.Grid, row As Integer, col As Integer)
+        Press(grid, Keys.Control Or Keys.Home) : Press(grid, Keys.Home)
+        For i = grid.FixedRows + 1 To row : Press(grid, Keys.Down) : Next
+        For i = grid.FixedCols + 1 To col : Press(grid, Keys.Right) : Next
+        Assert.AreEqual(row, grid.Selection.FirstRow, "current row")
+    End Sub
+
     ''' <summary>Types path into Mono's file dialog (its file name box) and presses its Save or Open button.</summary>
     Public Sub ChooseFile(dialog As Form, path As String)
         Dim all As New List(Of Control)
