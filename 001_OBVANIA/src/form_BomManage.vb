@@ -1533,6 +1533,11 @@ Public Class form_BomManage
     End Sub
 
     Private Sub bt_QueryQuick_Click(sender As Object, e As EventArgs) Handles bt_QueryQuick.Click
+        ' As in 查询ToolStripMenuItem_Click: m_Table may still hold the last BOM load or CHECK TABLE.
+        If m_Table IsNot Nothing Then
+            m_Table.Dispose()
+        End If
+        m_Table = New DataTable
         QueuePart(tb_Desc.Text)
     End Sub
 

@@ -425,7 +425,9 @@ Public Class form_PartNumber
                 If Val(Me.grid_ImportPartNoList.Cell(APPENDROW, 5).Text) < 0.01 Then
                     Me.grid_ImportPartNoList.Cell(APPENDROW, 5).Text = "0.01"
                 End If
-                Me.num_Weight.Text = Me.grid_ImportPartNoList.Cell(AutoImport_CurrentRow, 5).Text
+                ' Value, not Text: under Mono a second Text assignment (the first is in GetItemFromGrid)
+                ' does not reach Value, which the save reads.
+                Me.num_Weight.Value = Val(Me.grid_ImportPartNoList.Cell(AutoImport_CurrentRow, 5).Text)
                 ' The row number and "OK" are written before the save runs. The save's result
                 ' shows only in message boxes and the log.
                 grid_ImportPartNoList.Cell(APPENDROW, 7).Text = APPENDROW

@@ -121,6 +121,14 @@ Public Class BomTests
                                           Dim f = OpenWizard(main, "TOP")
                                           Dim g = f.GrdSourceBom
                                           Assert.AreEqual(s_Tag & " 10K|R1|R0603|1", GridRow(g, 1, 1, 2, 3, 4))
+                                          ' 快速查询 by 料号 right after the BOM was opened lists the part query's own columns.
+                                          f.tb_PartNumber.Text = Pn("C1")
+                                          f.bt_QueryQuick.PerformClick()
+                                          g.Cell(2, form_BomManage.SourceGridCols.注释).SetFocus()
+                                          f.GrdQueueResult.Cell(1, 1).SetFocus()
+                                          Raise(f.GrdQueueResult, "OnDoubleClick", EventArgs.Empty)
+                                          Assert.AreEqual(Pn("C1") & "|名C1|规格C1|个|0.25", GridRow(g, 2, 7, 8, 9, 10, 11))
+                                          f.tb_PartNumber.Text = ""
                                           ' Search row 1 by its 注释 and the number in its 型号: only R1 ("<tag> 10K 0603") matches.
                                           g.Cell(1, form_BomManage.SourceGridCols.注释).SetFocus()
                                           f.查询ToolStripMenuItem.PerformClick()

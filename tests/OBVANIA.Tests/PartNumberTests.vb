@@ -203,7 +203,7 @@ Public Class PartNumberTests
                 Application.DoEvents()
                 Dim g = f.grid_ImportPartNoList
                 ' ERP columns: 料号, 品名, 规格描述, 单位, 单重 (the weight column is the fifth).
-                Clipboard.SetText(a & vbTab & "甲" & vbTab & "规甲" & vbTab & "个" & vbTab & "0.5" & vbCrLf & b & vbTab & "乙" & vbTab & "规乙" & vbCrLf)
+                Clipboard.SetText(a & vbTab & "甲" & vbTab & "规甲" & vbTab & "个" & vbTab & "0.5" & vbCrLf & b & vbTab & "乙" & vbTab & "规乙" & vbTab & vbTab & "0.004" & vbCrLf)
                 ClickCell(g, 1, 1)
                 Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
                 CollectionAssert.IsEmpty(Ui.Run(Sub() f.btn_ImportAll.PerformClick()))
