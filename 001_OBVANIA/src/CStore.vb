@@ -26,7 +26,7 @@ Public Class CStore
         ' Column names come from m_COLS_NAME starting at index 1, so 仓库序号 is never written.
         Query = "INSERT INTO `" & cst_TABLE_NAME & "` ("
         Dim bFirstCol As Boolean = True
-        For n = 1 To COLS.max - 1
+        For n = 1 To COLS.仓库地点
             If bFirstCol Then
                 bFirstCol = False
             Else
