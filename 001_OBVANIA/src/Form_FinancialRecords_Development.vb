@@ -425,6 +425,7 @@ Public Class Form_FinancialRecords_Development
             bIncomeFlag = mdl_Common.isDoubleValue(incomeText)
             If Not bIncomeFlag Then
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Red
+                bValid = False
             Else
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
@@ -435,6 +436,7 @@ Public Class Form_FinancialRecords_Development
             bExpenseFlag = mdl_Common.isDoubleValue(expenseText)
             If Not bExpenseFlag Then
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Red
+                bValid = False
             Else
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
@@ -449,11 +451,11 @@ Public Class Form_FinancialRecords_Development
             bValid = False
         Else
             ' The blank side becomes "0" so that the balance and the insert get a number.
-            If Not bIncomeFlag Then
+            If Not bIncomeFlag AndAlso (incomeText.Length = 0 OrElse incomeText = "0") Then
                 Grid1.Cell(rowIndex, COLS.收入).Text = "0"
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
-            If Not bExpenseFlag Then
+            If Not bExpenseFlag AndAlso (expenseText.Length = 0 OrElse expenseText = "0") Then
                 Grid1.Cell(rowIndex, COLS.支出).Text = "0"
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
