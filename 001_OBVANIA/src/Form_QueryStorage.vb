@@ -117,7 +117,7 @@ Public Class Form_QueryStorage
         For i As Integer = 1 To Grid1.Rows - 1
             Grid1.Cell(i, COLS.序号).Text = CStr(i)
         Next
-        LoadGridInfo("料号查询", Grid1)
+        LoadGridInfo("物料库存查询", Grid1)
         Grid1.AllowUserSort = True
     End Sub
     Private Sub bt_Clear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_Clear.Click
@@ -243,7 +243,7 @@ Public Class Form_QueryStorage
                                     Grid1.Cell(i, iCol).Text = CStr(count)
                                     storeSum += count
                                     Grid1.Cell(i, COLS.料号).ForeColor = Color.Green
-                                    bOK = True
+                                    bOK = (j = 0 OrElse bOK)
                                 Else
                                     Grid1.Cell(i, COLS.料号).ForeColor = Color.Red
                                     bOK = False
@@ -277,12 +277,10 @@ Public Class Form_QueryStorage
                                 Grid1.Cell(i, COLS.总数量).ForeColor = Color.Blue
 
 
-                                ' Columns 5 to 8 are the count and bin cells of the first two
-                                ' warehouses.
-                                Grid1.Cell(i, COLS.总数量 + 1).Alignment = FlexCell.AlignmentEnum.CenterCenter
-                                Grid1.Cell(i, COLS.总数量 + 2).Alignment = FlexCell.AlignmentEnum.CenterCenter
-                                Grid1.Cell(i, COLS.总数量 + 3).Alignment = FlexCell.AlignmentEnum.CenterCenter
-                                Grid1.Cell(i, COLS.总数量 + 4).Alignment = FlexCell.AlignmentEnum.CenterCenter
+                                ' iCol and iCol + 1 are the count and bin cells of this
+                                ' warehouse.
+                                Grid1.Cell(i, iCol).Alignment = FlexCell.AlignmentEnum.CenterCenter
+                                Grid1.Cell(i, iCol + 1).Alignment = FlexCell.AlignmentEnum.CenterCenter
                             End If
                         Else
                             bOK = False
@@ -294,8 +292,8 @@ Public Class Form_QueryStorage
                     ' count and bin column pair.
                     iCol += 2
                 Next
-                ' bOK is overwritten for every warehouse, so the total is written when the last
-                ' warehouse's count query succeeded. With no warehouses bOK stays False and every
+                ' bOK stays True only when every warehouse's count query succeeded, so the total
+                ' is written only then. With no warehouses bOK stays False and every
                 ' row counts as failed.
                 If bOK Then  '全部仓库都查询到了
                     Grid1.Cell(i, COLS.总数量).Text = CStr(storeSum)
