@@ -66,6 +66,7 @@ Public Class Form_QueryStorageRecord
         sqlQuery = "SELECT " + suffixString
         sqlQuery = sqlQuery + " FROM `" + CMaterialInOut.cst_TABLE_NAME + "` "
         sqlQuery = sqlQuery + " WHERE `" + CMaterialInOut.m_COLS_NAME(2) + "`= '" + safePartNumber + "' "
+        sqlQuery = sqlQuery + " ORDER BY `" + CMaterialInOut.m_COLS_NAME(0) + "`"
 
         Dim bSuccess As Boolean
         bSuccess = False
@@ -202,18 +203,19 @@ Public Class Form_QueryStorageRecord
     End Sub
 
     Private Sub btn_SaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_SaveAs.Click
-        Dim theDia As New SaveFileDialog
+        Using theDia As New SaveFileDialog
 
-        theDia.DefaultExt = "xls"
-        theDia.Filter = "Excel File|*.xls"
-        If theDia.ShowDialog <> DialogResult.OK Then
-            Exit Sub
-        End If
+            theDia.DefaultExt = "xls"
+            theDia.Filter = "Excel File|*.xls"
+            If theDia.ShowDialog <> DialogResult.OK Then
+                Exit Sub
+            End If
 
-        If Grid1.ExportToExcel(theDia.FileName, True, True) = True Then
-            MsgBox("保存为Excel成功：" + theDia.FileName)
-        Else
-            MsgBox("保存失败!")
-        End If
+            If Grid1.ExportToExcel(theDia.FileName, True, True) = True Then
+                MsgBox("保存为Excel成功：" + theDia.FileName)
+            Else
+                MsgBox("保存失败!")
+            End If
+        End Using
     End Sub
 End Class
