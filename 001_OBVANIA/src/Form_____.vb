@@ -149,6 +149,8 @@ Public Class Form_备份管理
                 Next
 
                 ProgressBar1.Visible = False
+            Else
+                flag = False
             End If
 
             bomName.Clear()
