@@ -273,6 +273,9 @@ Public Class Form_合并备料查询
             ' QueryBom and before any other query that reuses m_Table.
             If (QueryBom(tempBomPn, m_Table)) Then
                 CompareAndFillToGridByDataTable(index)
+            Else
+                MsgBox("查询料表错误,料号:" + tempBomPn)
+                Return
             End If
 
         Next
@@ -437,6 +440,8 @@ Public Class Form_合并备料查询
                 ' Per-BOM columns start right after the 8 fixed columns (COLS_QUERYINFO.max), in
                 ' validBomPnList order. For example, the second BOM (bomIndex 1) writes its share
                 ' to column 9.
+                Dim bomCellText As String = Grid_QueryInfo.Cell(findRowIndex, 8 + bomIndex).Text
+                If (bomCellText.Length > 0) Then currentTotalCount += CInt(bomCellText)
                 Grid_QueryInfo.Cell(findRowIndex, 8 + bomIndex).Text = currentTotalCount
 
             Next
