@@ -56,7 +56,7 @@ Public Class LoginForm1
         CAccountManage.AccessRight = 1
 
         If db_User.QueryItem(sUserName, sSelectedPwd, sRole, r_Right) = ERROR_CODE.SUCCESS Then
-            If StrComp(sUserPwd, sSelectedPwd, CompareMethod.Text) = 0 Then
+            If StrComp(sUserPwd, sSelectedPwd, CompareMethod.Binary) = 0 Then
                 If r_Right(0) = "开启" Then
                     Return (1)
                 Else
@@ -107,6 +107,7 @@ Public Class LoginForm1
                 Else
                     Me.Show()
                 End If
+                pMainForm.Dispose()
             Else
                 MsgBox("保存登录信息失败!")
             End If
