@@ -401,7 +401,7 @@ Public Class form_Material
         sender As Object,
         e As EventArgs
         ) Handles bt_Query.Click
-        If (tb_PartNumber.Text.Length < 0) Then
+        If (tb_PartNumber.Text.Length <= 0) Then
             Exit Sub
         End If
         GetPartNumberInformation(tb_PartNumber.Text)
