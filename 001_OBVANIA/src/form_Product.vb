@@ -82,6 +82,7 @@ Public Class form_Product
         Dim info As String = ""
 
         tb_PartNumberInfo.Text = ""
+        PictureBox1.BackgroundImage = Nothing
         Dim ret As Boolean = False
 
         ' Only the preview branch asks for image data; the other overload skips it and the picture
