@@ -12,7 +12,14 @@ Module mdl_Common
     Function GetLocalIPAddress() As String
         Dim strHostName As String = System.Net.Dns.GetHostName()
         Dim hostAddress As IPAddress
-        hostAddress = System.Net.Dns.GetHostEntry(strHostName).AddressList.GetValue(0)
+        Dim addrList As IPAddress() = System.Net.Dns.GetHostEntry(strHostName).AddressList
+        hostAddress = addrList(0)
+        For Each addr As IPAddress In addrList
+            If addr.AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
+                hostAddress = addr
+                Exit For
+            End If
+        Next
 
         Return hostAddress.ToString
 
@@ -77,13 +84,15 @@ Module mdl_Common
         Dim zoomImg As System.Drawing.Bitmap = New System.Drawing.Bitmap(zoomRect.Width, zoomRect.Height, PixelFormat.Format24bppRgb) '作画布
         Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(zoomImg)
         g.DrawImage(image, zoomRect, New Rectangle(0, 0, image.Width, image.Height), GraphicsUnit.Pixel)
+        g.Dispose()
 
         Return zoomImg
     End Function
 
     Public Function GetBytesFromImage(ByVal image As Image, ByRef picBuffer() As Byte) As Boolean
-        Dim ms As New System.IO.MemoryStream(picBuffer)
+        Dim ms As New System.IO.MemoryStream()
         image.Save(ms, System.Drawing.Imaging.ImageFormat.Bmp)
+        picBuffer = ms.ToArray()
         Return True
     End Function
 
