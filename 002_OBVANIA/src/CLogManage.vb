@@ -112,7 +112,7 @@ Public Class CLogManage
 
         End If
 
-        Return True
+        Return False
 
     End Function
 
