@@ -155,9 +155,12 @@ Public Class CMaterialInOut
         If (SQL_DataReader(RIGHTS.MANAGE, cmd, result)) Then
 
             Try
-                ' On an empty table, Count becomes 0 but the NULL MIN cannot convert to Int32, so
-                ' ACCESS is returned with Count already set.
+                ' On an empty table, Count becomes 0 and SUCCESS is returned without reading the
+                ' NULL MIN and MAX.
                 Count = result(0)
+                If (Count = 0) Then
+                    Return ERROR_CODE.SUCCESS
+                End If
                 minIndex = result(1)
                 maxIndex = result(2)
 
