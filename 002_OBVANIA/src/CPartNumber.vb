@@ -180,14 +180,14 @@ Public Class CPartNumber
         ' The size is only a placeholder. Reading up to COLS.供应商ID needs the call to hand back an
         ' array holding every column.
         Dim datas(0) As Object
-        ' A NULL in any copied column fails the conversion below, and that exception is not caught
+        ' A NULL in any copied column other than 图片 fails the conversion below, and that exception is not caught
         ' here.
         If SQL_DataReader(RIGHTS.READ_WRITE, qcmd, datas) Then
             物料名称 = datas(COLS.物料名称)
             规格描述 = datas(COLS.规格描述)
             单位 = datas(COLS.单位)
             单重 = datas(COLS.单重)
-            图片 = datas(COLS.图片)
+            If IsDBNull(datas(COLS.图片)) Then 图片 = Nothing Else 图片 = datas(COLS.图片)
             供应商ID = datas(COLS.供应商ID)
             Return ERROR_CODE.SUCCESS
         End If
