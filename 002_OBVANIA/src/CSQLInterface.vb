@@ -35,7 +35,7 @@ Public Class CSQLInterface
             sdAdapter.Fill(r_Table)
             Success = True
         Catch ex As Exception
-
+            System.Diagnostics.Trace.WriteLine("Query failed: " + ex.ToString())
         End Try
         Try
             m_SqlConn.Close()
@@ -55,7 +55,7 @@ Public Class CSQLInterface
                 Success = True
             End If
         Catch ex As Exception
-
+            System.Diagnostics.Trace.WriteLine("ExeCommand failed: " + ex.ToString())
         End Try
         Try
             m_SqlConn.Close()
