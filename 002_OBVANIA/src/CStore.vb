@@ -37,7 +37,7 @@ Public Class CStore
         Dim qcmd As String = "INSERT INTO `" + cst_TABLE_NAME + "` ("
         Dim bFirst As Boolean = True
 
-        For i As Integer = 1 To COLS.max - 1
+        For i As Integer = 1 To COLS.仓库地点
             If bFirst Then
                 bFirst = False
             Else
