@@ -421,6 +421,7 @@ Public Class Form_FinancialRecords_Development
             bIncomeValid = isDoubleValue(strInCome)
             If bIncomeValid = False Then
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Red
+                bReturn = False
             Else
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
@@ -430,6 +431,7 @@ Public Class Form_FinancialRecords_Development
             bExpensesValid = isDoubleValue(strExpenses)
             If bExpensesValid = False Then
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Red
+                bReturn = False
             Else
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
@@ -444,11 +446,11 @@ Public Class Form_FinancialRecords_Development
         Else
             ' Writing "0" into the side that was not given lets the save step convert both cells
             ' to Double without an empty string.
-            If bIncomeValid = False Then
+            If strInCome.Length = 0 OrElse strInCome = "0" Then
                 Grid1.Cell(rowIndex, COLS.收入).Text = "0"
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
-            If bExpensesValid = False Then
+            If strExpenses.Length = 0 OrElse strExpenses = "0" Then
                 Grid1.Cell(rowIndex, COLS.支出).Text = "0"
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
