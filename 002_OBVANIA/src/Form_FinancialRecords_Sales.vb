@@ -462,6 +462,7 @@ Public Class Form_FinancialRecords_Sales
         Dim sqlCol As String
         Dim sqlRowString As String
         sqlCol = ""
+        sqlRowString = ""
         Dim iCol As Integer = 0
         ' The column list comes from the Insert flags, and 序号 is excluded. The value loop below
         ' must use the same flags in the same order, with 操作人 last on both sides.
@@ -499,17 +500,20 @@ Public Class Form_FinancialRecords_Sales
                 Next
                 sqlCalString = sqlCalString + ",'" + MySql.Data.MySqlClient.MySqlHelper.EscapeString(Current_UserName) + "'"
 
-                sqlRowString = sqlPrefix + "(" + sqlCol + ") values(" + sqlCalString + ")"
-
-                ' Each row is its own INSERT statement. The loop stops at the first failure, and
-                ' no transaction is opened here around the rows already sent.
-                If Not SQL_ExeCommand(RIGHTS.R_INPUT2, sqlRowString) Then
-                    bVal = False
-                    Exit For
+                If (sqlRowString.Length > 0) Then
+                    sqlRowString = sqlRowString + ","
                 End If
+                sqlRowString = sqlRowString + "(" + sqlCalString + ")"
 
             End If
         Next
+
+        ' All rows are sent as one multi-row INSERT statement, so the batch is applied as a whole.
+        If sqlRowString.Length > 0 Then
+            If Not SQL_ExeCommand(RIGHTS.R_INPUT2, sqlPrefix + "(" + sqlCol + ") values" + sqlRowString) Then
+                bVal = False
+            End If
+        End If
         Return bVal
     End Function
 
