@@ -82,7 +82,7 @@ Public Class Form_QueryStorage
         Me.Top = My.Settings.FORM_QUERYSTORAGE_Y
         Me.WindowState = My.Settings.FORM_QUERYSTORAGE_WINSTATE
         '--------------------check right--------------------
-        If Current_Rights(3) And RIGHTS.READ AndAlso Current_Rights(4) And RIGHTS.READ Then
+        If (Current_Rights(3) And RIGHTS.READ) AndAlso (Current_Rights(4) And RIGHTS.READ) Then
         Else
             ' Query and Add are disabled unless the rights check above passes.
             bt_Query.Enabled = False
@@ -333,10 +333,8 @@ Public Class Form_QueryStorage
                                 Grid1.Cell(i, COLS.总数量).Alignment = CType(10, FlexCell.AlignmentEnum)
                                 Grid1.Cell(i, COLS.总数量).FontBold = True
                                 Grid1.Cell(i, COLS.总数量).ForeColor = Color.Blue
-                                Grid1.Cell(i, 5).Alignment = CType(10, FlexCell.AlignmentEnum)
-                                Grid1.Cell(i, 6).Alignment = CType(10, FlexCell.AlignmentEnum)
-                                Grid1.Cell(i, 7).Alignment = CType(10, FlexCell.AlignmentEnum)
-                                Grid1.Cell(i, 8).Alignment = CType(10, FlexCell.AlignmentEnum)
+                                Grid1.Cell(i, k).Alignment = CType(10, FlexCell.AlignmentEnum)
+                                Grid1.Cell(i, k + 1).Alignment = CType(10, FlexCell.AlignmentEnum)
                             End If
                         Else
                             bExist = False
