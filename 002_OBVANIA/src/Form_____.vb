@@ -210,6 +210,8 @@ Public Class Form_备份管理
                 Next
 
                 ProgressBar1.Visible = False
+            Else
+                bReturn = False
             End If
             tableList.Clear()
         End If
