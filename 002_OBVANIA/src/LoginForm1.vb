@@ -46,7 +46,7 @@ Public Class LoginForm1
 
         If newLogin.QueryItem(username, userPassword, userRight, r_Right) = ERROR_CODE.SUCCESS Then
             ''获取用户密码,检查密码是否正确
-            If StrComp(password1, userPassword, CompareMethod.Text) = 0 Then
+            If StrComp(password1, userPassword, CompareMethod.Binary) = 0 Then
                 If r_Right(0) = "开启" Then
                     ''登录检查成功,保存用户名,确定后记录登录信息到LOG
                     Return True
@@ -156,6 +156,9 @@ Public Class LoginForm1
             End If
 
             My.Settings.TXT_PASSWORD = PasswordTextBox.Text
+            My.Settings.Save()
+        Else
+            My.Settings.TXT_PASSWORD = ""
             My.Settings.Save()
         End If
     End Sub
