@@ -111,7 +111,7 @@ Public Class form_BomManage
 
         ' Grows the grid to the table's row count plus 100 spare rows; for example, 620 table rows
         ' give 720.
-        If Grid1.Rows < m_Table.Rows.Count Then
+        If Grid1.Rows <= m_Table.Rows.Count Then
             Grid1.Rows = m_Table.Rows.Count + 100
         End If
         Dim gridRow As Integer = 0
@@ -382,6 +382,9 @@ Public Class form_BomManage
     Private Function SaveBom(ByVal bomName As String) As Boolean
         Dim tempBomName As String
         tempBomName = bomName + "_temp"
+        If DropBom(tempBomName) = False Then
+            Return False
+        End If
         If CreateBom(tempBomName) = False Then
             Return False
         End If
@@ -536,12 +539,13 @@ Public Class form_BomManage
                 Grid1.Cell(gridRowIndex, COLS.单价).Text = busiPrice
                 ' The unit total is price times the quantity text; for example, 1.5 and "4" give
                 ' 6.
-                Grid1.Cell(gridRowIndex, COLS.单位总价).Text = busiPrice * yongliang
+                Grid1.Cell(gridRowIndex, COLS.单位总价).Text = busiPrice * Val(yongliang)
                 Grid1.Cell(gridRowIndex, COLS.图片).Text = ""
                 Dim pict As System.Drawing.Image = GetImageFromBytes(bytes)
-                If Grid1.Images.Count >= gridRowIndex Then
+                Try
                     Grid1.Images.Remove(gridRowIndex.ToString)
-                End If
+                Catch ex As Exception
+                End Try
                 Grid1.Images.Add(pict, gridRowIndex.ToString)
                 Grid1.Cell(gridRowIndex, COLS.图片).SetImage(gridRowIndex.ToString)
                 res = True
@@ -552,7 +556,7 @@ Public Class form_BomManage
                 Grid1.Cell(gridRowIndex, COLS.规格描述).Text = typ
                 Grid1.Cell(gridRowIndex, COLS.单位).Text = unit
                 Grid1.Cell(gridRowIndex, COLS.单价).Text = busiPrice
-                Grid1.Cell(gridRowIndex, COLS.单位总价).Text = busiPrice * yongliang
+                Grid1.Cell(gridRowIndex, COLS.单位总价).Text = busiPrice * Val(yongliang)
                 Grid1.Cell(gridRowIndex, COLS.图片).Text = ""
                 res = True
             End If
@@ -757,7 +761,7 @@ end_of_total:
         End If
         Dim exist As Boolean
         exist = False
-        If CheckBomExist(m_CurrentBomPN, exist) = False Then
+        If CheckBomExist(m_CurrentBomPN, exist) = False OrElse exist = False Then
             MsgBox("指定料号对应BOM不存在！")
             Exit Sub
         End If
