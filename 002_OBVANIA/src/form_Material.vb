@@ -310,6 +310,10 @@ Public Class form_Material
         Dim nItemCount As Integer = Convert.ToInt32(num_Count.Value)
 
         nCount = m_PartNumber.GetStockSum(combo_StoreName.Text, combo_StoreLoc.Text, bOK)
+        If bOK = False Then
+            MsgBox("查询库存失败: 请检查网络连接或联系管理员!")
+            Return
+        End If
 
         ' Balance after this entry, passed to AddItem. Stock 5: withdrawing 3 gives 2, withdrawing
         ' 8 is refused, receiving 4 gives 9.
@@ -376,7 +380,7 @@ Public Class form_Material
     End Sub
 
     Private Sub bt_Query_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_Query.Click
-        If (tb_PartNumber.Text.Length >= 0) Then
+        If (tb_PartNumber.Text.Length > 0) Then
             GetPartNumberInformation(tb_PartNumber.Text)
         End If
     End Sub
