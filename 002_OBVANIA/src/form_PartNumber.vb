@@ -182,8 +182,12 @@ Public Class form_PartNumber
 
         If fd.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
 
-        ' Image.FromFile keeps the file locked while the image is in use.
-        PictureBox1.BackgroundImage = System.Drawing.Image.FromFile(fd.FileName)
+        ' The file is copied into a bitmap, so it is not kept locked while the image is in use.
+        Dim oldImage As Image = PictureBox1.BackgroundImage
+        Using img As Image = System.Drawing.Image.FromFile(fd.FileName)
+            PictureBox1.BackgroundImage = New Bitmap(img)
+        End Using
+        If Not oldImage Is Nothing Then oldImage.Dispose()
 
     End Sub
 
@@ -282,7 +286,7 @@ Public Class form_PartNumber
                 ret = m_PartNumber.QueryInformation(TotalItem, MinItemIndex, MaxItemIndex)
                 If ret = ERROR_CODE.SUCCESS Then
                     '查询保存的序号
-                    m_PartNumber.QueryItemIndex(tb_PartNumber.Text, ItemIndex)
+                    ret = m_PartNumber.QueryItemIndex(tb_PartNumber.Text, ItemIndex)
                     If ret = ERROR_CODE.SUCCESS Then
                         lbl_QueryInfo.Text = "保存序号: " & ItemIndex & ", 最小序号: " & MinItemIndex & ", 最大序号: " & MaxItemIndex & ", 总条数: " & TotalItem
                         AddLog("成功添加: " & ItemIndex & "," & tb_PartNumber.Text & "," & tb_Name.Text & "," & tb_Descr.Text & "," & combo_Unit.Text & "," & num_Weight.Value & "," & strSupplierID)
@@ -351,6 +355,7 @@ Public Class form_PartNumber
         combo_Unit.Text = "pcs"
         num_Weight.Value = 0
         combo_Supplier.Text = ""
+        strSupplierID = ""
 
         PictureBox1.BackgroundImage = Nothing
     End Sub
@@ -386,7 +391,9 @@ Public Class form_PartNumber
             End If
 
         Catch ex As Exception
-
+            cam = Nothing
+            MsgBox("摄像头操作失败: " & ex.Message)
+            chk_EnableCam.Checked = False
         End Try
 
     End Sub
@@ -471,7 +478,6 @@ Public Class form_PartNumber
                 num_Weight.Text = grid_ImportPartNoList.Cell(AutoImport_CurrentRow, 5).Text
                 'submit data
                 grid_ImportPartNoList.Cell(iRow, 7).Text = iRow
-                grid_ImportPartNoList.Cell(iRow, 8).Text = "OK"
 
                 ' bt_New has cleared the supplier combo, so CheckInputValid leaves this "01" in
                 ' place for the save.
@@ -479,7 +485,9 @@ Public Class form_PartNumber
 
                 ' Each row goes through the same validation and overwrite prompt as a manual save,
                 ' so an existing part number asks once per row.
+                lbl_QueryInfo.Text = ""
                 bt_Save.PerformClick()
+                If lbl_QueryInfo.Text.Length > 0 Then grid_ImportPartNoList.Cell(iRow, 8).Text = "OK"
 
             Else
 
