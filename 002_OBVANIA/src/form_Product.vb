@@ -70,6 +70,7 @@ Public Class form_Product
 
 
         tb_PartNumberInfo.Text = ""
+        PictureBox1.BackgroundImage = Nothing
         Result = False
 
         ' Only the preview path asks QueryItem for the image. Otherwise the picture is cleared, so
