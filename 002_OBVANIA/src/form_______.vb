@@ -226,9 +226,12 @@ Public Class Form_合并备料查询
         '查询每个BOM_PN并填入.
         For bomIndex As Integer = 0 To validBomPnCount - 1
             Dim bomName As String = validBomPnList.Item(bomIndex)
-            ' A BOM that cannot be read is skipped, and its column stays empty.
+            ' A BOM that cannot be read stops the run with a message.
             If (QueryBom(bomName, m_Table)) Then
                 CompareAndFillToGridByDataTable(bomIndex)
+            Else
+                MsgBox("查询BOM料表错误,料号:" & bomName)
+                Return
             End If
         Next
         '查找Partnumber的Name及其它信息
@@ -355,7 +358,7 @@ Public Class Form_合并备料查询
                 ' Per-BOM columns start at 8, right after the fixed COLS_QUERYINFO columns, in the
                 ' same order InitGrid_QueryInfo added their headers, so column 8 + bomIndex
                 ' belongs to this BOM.
-                Grid_QueryInfo.Cell(tmp_gridRowIndex, 8 + bomIndex).Text = rGridRowCount
+                Grid_QueryInfo.Cell(tmp_gridRowIndex, 8 + bomIndex).Text = CInt(Val(Grid_QueryInfo.Cell(tmp_gridRowIndex, 8 + bomIndex).Text)) + rGridRowCount
             Next
         End If
 
