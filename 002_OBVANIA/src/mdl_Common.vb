@@ -1,12 +1,15 @@
 Imports System.Net.Dns
 Imports System.Net
+Imports System.Net.Sockets
 
 Public Module mdl_Common
     Public MainForm As Form1 = Nothing
 
     Function GetLocalIPAddress() As String
         Dim strHostName As String = GetHostName() ''获取本地计算机名
-        Dim ipAddress As IPAddress = CType(GetHostEntry(strHostName).AddressList.GetValue(0), IPAddress) '' 获取本地计算机的IP地址
+        Dim addressList() As IPAddress = GetHostEntry(strHostName).AddressList
+        Dim ipv4Address As IPAddress = Array.Find(addressList, Function(a) a.AddressFamily = AddressFamily.InterNetwork)
+        Dim ipAddress As IPAddress = If(ipv4Address, CType(addressList.GetValue(0), IPAddress)) '' 获取本地计算机的IP地址
         Return ipAddress.ToString
     End Function
 
@@ -36,14 +39,16 @@ Public Module mdl_Common
         bitmap = New Bitmap(imageRect.Width, imageRect.Height, Imaging.PixelFormat.Format24bppRgb)
         imageGraphics = Graphics.FromImage(bitmap)
         imageGraphics.DrawImage(image, imageRect, New Rectangle(0, 0, image.Width, image.Height), GraphicsUnit.Pixel)
+        imageGraphics.Dispose()
         Return bitmap
     End Function
 
     Public Function GetBytesFromImage(ByVal image As Image, ByRef picBuffer() As Byte) As Boolean
         '' 转换缓冲区 
-        Dim mstream As New System.IO.MemoryStream(picBuffer)
+        Dim mstream As New System.IO.MemoryStream()
 
         image.Save(mstream, Imaging.ImageFormat.Bmp)
+        picBuffer = mstream.ToArray()
         Return True
     End Function
 
