@@ -581,6 +581,7 @@ Public Class Form_FinancialRecords_Development
         Dim sql As String = "INSERT INTO `" & cst_TABLE_NAME & "` "
 
         Dim sqlField As String = ""
+        Dim sqlRows As String = ""
 
         For j = 0 To COLS.max - 1 Step 1
             If (m_COLS_NAME(j, COLS_PROP.Insert) = "1") Then
@@ -622,16 +623,19 @@ Public Class Form_FinancialRecords_Development
             '输入操作人
             sqlValue = sqlValue & ",'" & MySqlHelper.EscapeString(mdl_SQLAccessManage.Current_UserName) & "'"
 
-            Dim FullSql As String = sql & "(" & sqlField & ") " & "values(" & sqlValue & ")"
-
-            ' Stops at the first failed insert. Rows inserted before it stay stored, and the grid
-            ' already holds the new balances.
-            If Not mdl_SQLAccessManage.SQL_ExeCommand(COL_RIGHTS.财务管理, FullSql) Then
-                retBool = False
-                Exit For
+            If (sqlRows.Length > 0) Then
+                sqlRows = sqlRows & ","
             End If
+            sqlRows = sqlRows & "(" & sqlValue & ")"
 
         Next i
+
+        ' All rows go in one multi-row INSERT, so a failed save stores none of them.
+        If sqlRows.Length > 0 Then
+            If Not mdl_SQLAccessManage.SQL_ExeCommand(COL_RIGHTS.财务管理, sql & "(" & sqlField & ") " & "values" & sqlRows) Then
+                retBool = False
+            End If
+        End If
         Return retBool
     End Function
 

@@ -409,6 +409,7 @@ Public Class Form_FinancialRecords_Sales
             lIsIncomeValid = isDoubleValue(lRowIncome)
             If (lIsIncomeValid = False) Then
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Red
+                lIsValid = False
             Else
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
@@ -418,6 +419,7 @@ Public Class Form_FinancialRecords_Sales
             lIsPayoutValid = isDoubleValue(lRowPayout)
             If (lIsPayoutValid = False) Then
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Red
+                lIsValid = False
             Else
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
@@ -433,11 +435,11 @@ Public Class Form_FinancialRecords_Sales
 
         Else
 
-            If (lIsIncomeValid = False) Then
+            If (lIsIncomeValid = False) AndAlso ((lRowIncome.Length = 0) OrElse (lRowIncome = "0")) Then
                 Grid1.Cell(rowIndex, COLS.收入).Text = "0"
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
-            If (lIsPayoutValid = False) Then
+            If (lIsPayoutValid = False) AndAlso ((lRowPayout.Length = 0) OrElse (lRowPayout = "0")) Then
                 Grid1.Cell(rowIndex, COLS.支出).Text = "0"
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
@@ -621,18 +623,22 @@ Public Class Form_FinancialRecords_Sales
                 lValue += ",'" + MySqlHelper.EscapeString(If(Current_UserName, "")) + "'"
 
 
-                lSql = lCommand + "(" + lItemValue + ") values(" + lValue + ")"
-
-                '执行sql查询操作
-                If (SQL_ExeCommand(COL_RIGHTS.财务管理, lSql) = False) Then
-                    lSaveOK = False
-                    Exit For
-
+                If (lSql.Length > 0) Then
+                    lSql += ","
                 End If
+                lSql += "(" + lValue + ")"
 
             End If
 
         Next
+
+        ' All rows go in one multi-row INSERT, so a failed save stores none of them.
+        '执行sql查询操作
+        If (lSql.Length > 0) Then
+            If (SQL_ExeCommand(COL_RIGHTS.财务管理, lCommand + "(" + lItemValue + ") values" + lSql) = False) Then
+                lSaveOK = False
+            End If
+        End If
 
         SaveFinancialRecordItems = lSaveOK
 

@@ -568,6 +568,7 @@ Public Class Form_FinancialRecords_Development
         Dim strSQLHeader = "INSERT INTO `" & cst_TABLE_NAME & "` "
         Dim strFields = ""
         Dim strValues As String
+        Dim strRows As String = ""
         'strFields写入列名
         For nIndex = 0 To COLS.记录时间
             If m_COLS_NAME(nIndex, COLS_PROP.Insert) = "1" Then
@@ -610,15 +611,19 @@ Public Class Form_FinancialRecords_Development
                 '"Current_UserName()" from mdl_SQLAccessManage.vb
                 strValues = strValues & ",'" & MySqlHelper.EscapeString(Current_UserName) & "'"
 
-                Dim strInsertSQL = strSQLHeader & "(" & strFields & ") values(" & strValues & ")"
-                ' Rows are inserted one statement at a time, and the loop stops at the first
-                ' failed statement.
-                If SQL_ExeCommand(RIGHTS.ManageFinancilaRecords, strInsertSQL) = False Then
-                    bReturn = False
-                    Exit For
+                If strRows.Length > 0 Then
+                    strRows = strRows & ","
                 End If
+                strRows = strRows & "(" & strValues & ")"
             End If
         Next
+
+        ' All rows go in one multi-row INSERT, so a failed save stores none of them.
+        If strRows.Length > 0 Then
+            If SQL_ExeCommand(RIGHTS.ManageFinancilaRecords, strSQLHeader & "(" & strFields & ") values" & strRows) = False Then
+                bReturn = False
+            End If
+        End If
 
         Return bReturn
     End Function

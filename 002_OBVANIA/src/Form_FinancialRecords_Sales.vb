@@ -333,6 +333,7 @@ Public Class Form_FinancialRecords_Sales
             bIn = mdl_Common.isDoubleValue(InputStr)
             If (Not bIn) Then
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Red
+                bval = False
             Else
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
@@ -343,6 +344,7 @@ Public Class Form_FinancialRecords_Sales
             bOut = mdl_Common.isDoubleValue(OutputStr)
             If (Not bOut) Then
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Red
+                bval = False
             Else
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
@@ -357,11 +359,11 @@ Public Class Form_FinancialRecords_Sales
             bval = False
         Else
             '填入0
-            If bIn = False Then
+            If bIn = False AndAlso (InputStr.Length = 0 OrElse InputStr = "0") Then
                 Grid1.Cell(rowIndex, COLS.收入).Text = "0"
                 Grid1.Cell(rowIndex, COLS.收入).BackColor = Color.Green
             End If
-            If bOut = False Then
+            If bOut = False AndAlso (OutputStr.Length = 0 OrElse OutputStr = "0") Then
                 Grid1.Cell(rowIndex, COLS.支出).Text = "0"
                 Grid1.Cell(rowIndex, COLS.支出).BackColor = Color.Green
             End If
