@@ -136,9 +136,8 @@ Public Class Form_QueryStorage
         For i = 1 To Grid1.Rows - 1
             Grid1.Cell(i, COLS.序号).Text = i
         Next
-        ' After adding, the column layout saved under "料号查询" is applied, not the one saved by
-        ' ColWidthChange.
-        CGirdInfo.LoadGridInfo("料号查询", Me.Grid1)
+        ' After adding, the column layout saved by ColWidthChange is applied again.
+        CGirdInfo.LoadGridInfo("物料库存查询", Me.Grid1)
         Grid1.AllowUserSort = True
     End Sub
 
@@ -304,7 +303,7 @@ Public Class Form_QueryStorage
                                     Grid1.Cell(i, k).Text = query_count
                                     sum += query_count
                                     Grid1.Cell(i, COLS.料号).ForeColor = Color.Green
-                                    bExist = True
+                                    bExist = (j = 0 OrElse bExist)
                                 Else
                                     Grid1.Cell(i, COLS.料号).ForeColor = Color.Red
                                     bExist = False
@@ -344,8 +343,9 @@ Public Class Form_QueryStorage
                     End If
                     k += 2
                 Next
-                ' bExist is overwritten for every warehouse, so the total and the success count
-                ' follow the last warehouse's result. Blank rows among the 500 count as failed.
+                ' bExist stays True only when every warehouse's count query succeeded, so only
+                ' then are the total and the success count written. Blank rows among the 500 count
+                ' as failed.
                 If bExist Then
                     Grid1.Cell(i, COLS.总数量).Text = CStr(sum)
                     success_count += 1
