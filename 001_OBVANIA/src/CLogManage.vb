@@ -61,6 +61,6 @@ Public Class CLogManage
 
             End Try
         End If
-        Return True
+        Return False
     End Function
 End Class

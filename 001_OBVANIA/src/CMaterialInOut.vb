@@ -105,9 +105,12 @@ Public Class CMaterialInOut
         Dim Values(0 To 0) As Object
         If mdl_SQLAccessManage.SQL_DataReader(mdl_Defs.RIGHTS.MANAGE, strCmd, Values) Then
             Try
-                ' With no rows, MIN and MAX are NULL, so CInt throws and ACCESS is returned. Count
-                ' has already been set to 0 by then.
+                ' With no rows, Count is 0 and SUCCESS is returned without reading the NULL MIN
+                ' and MAX.
                 Count = CInt(Values(0))
+                If Count = 0 Then
+                    Return mdl_Defs.ERROR_CODE.SUCCESS
+                End If
                 minIndex = CInt(Values(1))
                 maxIndex = CInt(Values(2))
                 Return mdl_Defs.ERROR_CODE.SUCCESS
