@@ -144,9 +144,9 @@ Public Class form_BomManage
         Dim SQLi As Integer
         Dim GridRow As Integer
         Dim GridCols As Integer
-        ' A table with more records than grid rows grows the grid to the record count plus 100
-        ' spare rows.
-        If Grid1.Rows < m_Table.Rows.Count Then Grid1.Rows = m_Table.Rows.Count + 100
+        ' A table with as many records as grid rows or more (row 0 is the header) grows the grid
+        ' to the record count plus 100 spare rows.
+        If Grid1.Rows <= m_Table.Rows.Count Then Grid1.Rows = m_Table.Rows.Count + 100
         GridRow = 0
         If m_Table.Rows.Count > 0 Then
 
@@ -464,7 +464,7 @@ Public Class form_BomManage
     ''' </summary>
     Private Function SaveBom(ByVal bomName As String) As Boolean
         Dim BomTempName As String = bomName & "_temp"
-        If Not CreateBom(BomTempName) Then
+        If Not DropBom(BomTempName) OrElse Not CreateBom(BomTempName) Then
             Return False
         ElseIf Not SaveBomItems(BomTempName) Then
             Return False
@@ -524,7 +524,7 @@ Public Class form_BomManage
 
     Private Function SaveBom2(ByVal bomName As String) As Boolean
         Dim BomTempName As String = bomName & "_temp"
-        If Not CreateBom(BomTempName) Then
+        If Not DropBom(BomTempName) OrElse Not CreateBom(BomTempName) Then
             Return False
         ElseIf Not SaveBomItems2(BomTempName) Then
             Return False
@@ -593,7 +593,7 @@ Public Class form_BomManage
     Private Function SaveBomContext(ByVal bomName As String) As Boolean
         Dim BomTempName As String = bomName & "_context_temp"
         Dim factBeseName As String = bomName & "_context"
-        If Not CreateContextBom(BomTempName) Then
+        If Not DropBom(BomTempName) OrElse Not CreateContextBom(BomTempName) Then
             Return False
         ElseIf Not SaveBomContextItems(BomTempName) Then
             Return False
@@ -832,9 +832,10 @@ Public Class form_BomManage
             If m_PartNumber.QueryItem(PN, PNItemName, PNDesc, PNUnit, PNMass, PNPic, PNProductorID) = ERROR_CODE.SUCCESS Then
                 Dim img As Image = GetImageFromBytes(PNPic)
                 '已存在该图片数据
-                If Grid1.Images.Count >= gridRowIndex Then
+                Try
                     Grid1.Images.Remove(gridRowIndex.ToString)
-                End If
+                Catch ex As Exception
+                End Try
                 Grid1.Images.Add(img, gridRowIndex.ToString)
                 Grid1.Cell(gridRowIndex, COLS.图片).SetImage(gridRowIndex.ToString)
                 bRet = True
@@ -1063,7 +1064,7 @@ Public Class form_BomManage
         bRet = False
 
         '检查BOM是否存在
-        If Not CheckBomExist(m_CurrentBomPN, bRet) Then
+        If Not CheckBomExist(m_CurrentBomPN, bRet) OrElse Not bRet Then
             MsgBox("指定料号对应BOM不存在！")
             Exit Sub
         End If
