@@ -150,8 +150,12 @@ Public Class form_PartNumber
     Private Sub bt_Browse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_Browse.Click
         Dim Dlg As New OpenFileDialog
         If Dlg.ShowDialog() <> DialogResult.OK Then Return
-        ' Image.FromFile keeps the file open as long as the image is in use.
-        PictureBox1.BackgroundImage = Image.FromFile(Dlg.FileName)
+        ' The file is copied into a bitmap, so it is not kept open while the image is in use.
+        Dim OldImage As Image = PictureBox1.BackgroundImage
+        Using Img As Image = Image.FromFile(Dlg.FileName)
+            PictureBox1.BackgroundImage = New Bitmap(Img)
+        End Using
+        If OldImage IsNot Nothing Then OldImage.Dispose()
     End Sub
 
     ''' <summary>
@@ -256,7 +260,7 @@ Public Class form_PartNumber
             Dim nTotalNum As Integer = 0
             Ret = m_PartNumber.QueryInformation(nTotalNum, nMin, nMax)
             If Ret = ERROR_CODE.SUCCESS Then
-                m_PartNumber.QueryItemIndex(tb_PartNumber.Text, index)
+                Ret = m_PartNumber.QueryItemIndex(tb_PartNumber.Text, index)
                 If Ret = ERROR_CODE.SUCCESS Then
                     lbl_QueryInfo.Text = "保存序号: " & index & ", 最小序号: " & nMin & ", 最大序号: " & nMax & ", 总条数: " & nTotalNum
 
@@ -308,6 +312,7 @@ Public Class form_PartNumber
         combo_Unit.Text = "pcs"
         num_Weight.Value = 0.0
         combo_Supplier.SelectedIndex = -1
+        strSupplierID = ""
         PictureBox1.BackgroundImage = Nothing
     End Sub
 
@@ -337,7 +342,9 @@ Public Class form_PartNumber
                 cam = Nothing
             End If
         Catch ex As Exception
-
+            cam = Nothing
+            MsgBox("摄像头操作失败: " & ex.Message)
+            chk_EnableCam.Checked = False
         End Try
     End Sub
 
@@ -428,16 +435,16 @@ Public Class form_PartNumber
                 ' Value, not Text: under Mono a second Text assignment (the first is in GetItemFromGrid)
                 ' does not reach Value, which the save reads.
                 Me.num_Weight.Value = Val(Me.grid_ImportPartNoList.Cell(AutoImport_CurrentRow, 5).Text)
-                ' The row number and "OK" are written before the save runs. The save's result
-                ' shows only in message boxes and the log.
+                ' "OK" is written only when the save shows its result line.
                 grid_ImportPartNoList.Cell(APPENDROW, 7).Text = APPENDROW
-                grid_ImportPartNoList.Cell(APPENDROW, 8).Text = "OK"
                 ' bt_New emptied the supplier box, so CheckInputValid keeps this value and the row
                 ' is saved with supplier "01".
                 strSupplierID = "01"
                 ' The rows are saved through the Save button. PerformClick does nothing on a
                 ' disabled button, so a user without WRITE rights saves nothing here.
+                lbl_QueryInfo.Text = ""
                 Me.bt_Save.PerformClick()
+                If lbl_QueryInfo.Text.Length > 0 Then grid_ImportPartNoList.Cell(APPENDROW, 8).Text = "OK"
             Else
                 ' The first marked row with an empty part number ends the whole import, and later
                 ' rows are not read.
