@@ -78,6 +78,7 @@ Public Class Form_QueryStorageRecord
         ' This is an exact match only, and the part number is escaped before it goes into the SQL
         ' text.
         sql_cmd &= " WHERE `" & CMaterialInOut.m_COLS_NAME(CMaterialInOut.COLS.料号) & "`" & "= '" & MySqlHelper.EscapeString(PartNumber) & "' "
+        sql_cmd &= " ORDER BY `" & CMaterialInOut.m_COLS_NAME(CMaterialInOut.COLS.序号) & "`"
 
         QueryStorageInOutRecords = False
         Dim cmd As String = sql_cmd
@@ -218,19 +219,20 @@ Public Class Form_QueryStorageRecord
     End Sub
 
     Private Sub btn_SaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_SaveAs.Click
-        Dim myDialog As New SaveFileDialog
-        myDialog.DefaultExt = "xls"
-        myDialog.Filter = "Excel File|*.xls"
+        Using myDialog As New SaveFileDialog
+            myDialog.DefaultExt = "xls"
+            myDialog.Filter = "Excel File|*.xls"
 
-        ' Cancelling writes nothing.
-        If myDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-            Exit Sub
-        End If
+            ' Cancelling writes nothing.
+            If myDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                Exit Sub
+            End If
 
-        If Grid1.ExportToExcel(myDialog.FileName, True, True) Then
-            MsgBox("保存为Excel成功：" & myDialog.FileName)
-        Else
-            MsgBox("保存失败!")
-        End If
+            If Grid1.ExportToExcel(myDialog.FileName, True, True) Then
+                MsgBox("保存为Excel成功：" & myDialog.FileName)
+            Else
+                MsgBox("保存失败!")
+            End If
+        End Using
     End Sub
 End Class
