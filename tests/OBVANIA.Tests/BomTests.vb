@@ -180,7 +180,7 @@ Public Class BomTests
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), s_Tag & "-merged.xls")
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "SUB", "R1", "C1")
-                                          MakeBom("TOP", "('SMT','" & Pn("R1") & "',2,'',0,'')", "('SMT','" & Pn("C1") & "',1,'',0,'')", "('DIP','" & Pn("SUB") & "',1,'',1,'')")
+                                          MakeBom("TOP", "('SMT','" & Pn("R1") & "',2,'',0,'')", "('SMT','" & Pn("C1") & "',1,'',0,'')", "('DIP','" & Pn("SUB") & "',1,'',1,'')", "('DIP','" & Pn("R1").ToLower() & "',1,'',0,'')")
                                           MakeBom("SUB", "('SMT','" & Pn("R1").ToLower() & "',3,'',0,'')")
                                           Exec("INSERT INTO 原料库存表 (入库出库,料号PN,数量) VALUES (0,'" & Pn("R1") & "',100),(1,'" & Pn("R1") & "',20),(0,'" & Pn("C1") & "',5)")
                                           Dim f = OpenMerged(main)
@@ -188,8 +188,8 @@ Public Class BomTests
                                           CollectionAssert.AreEqual({"查询完成."}, Ui.Run(Sub() f.bt_Go.PerformClick()))
                                           Dim q = f.Grid_QueryInfo
                                           Assert.AreEqual(Pn("TOP") & "|" & Pn("SUB"), GridRow(q, 0, 8, 9))
-                                          ' R1: 2 x 10 + 3 x 5 = 35 of a stock of 100 - 20.
-                                          Assert.AreEqual(Pn("R1") & "|名R1|规格R1 " & s_Tag & " 10K 0603|个|35|80|45|20|15", GridRow(q, 1, 1, 2, 3, 4, 5, 6, 7, 8, 9))
+                                          ' R1, on two rows of TOP: (2 + 1) x 10 + 3 x 5 = 45 of a stock of 100 - 20.
+                                          Assert.AreEqual(Pn("R1") & "|名R1|规格R1 " & s_Tag & " 10K 0603|个|45|80|35|30|15", GridRow(q, 1, 1, 2, 3, 4, 5, 6, 7, 8, 9))
                                           Assert.AreEqual(Pn("C1") & "|10|5|-5|10|", GridRow(q, 2, 1, 5, 6, 7, 8, 9))
                                           Assert.AreEqual(Pn("SUB") & "|10|0|-10", GridRow(q, 3, 1, 5, 6, 7))
                                           Assert.AreEqual(4, q.Rows)
@@ -214,9 +214,9 @@ Public Class BomTests
     End Sub
 
     <Test>
-    Public Sub SaveRefusesAnUnknownPartOrABadQuantityAndDeleteCanBeCancelled()
+    Public Sub SaveRefusesAnUnknownPartOrABadQuantityAndDeleteCanBeCancelledAndNeedsASavedBom()
         Ui.LoggedIn("admin", "admin", Sub(main)
-                                          Parts("TOP", "R1")
+                                          Parts("TOP", "R1", "SUB")
                                           MakeBom("TOP", "('SMT','" & Pn("R1") & "',2,'',0,'')")
                                           Dim f = OpenBoms(main)
                                           Query(f, Pn("TOP"))
@@ -228,6 +228,9 @@ Public Class BomTests
                                           CollectionAssert.AreEqual({"SMT|" & Pn("R1") & "|2"}, Sql("SELECT 工艺流程,料号PN,用量 FROM `bom_" & Pn("TOP") & "`"))
                                           Ui.Run(Sub() f.btDelete.PerformClick(), MsgBoxResult.Cancel)
                                           Assert.AreEqual(1, Sql("SHOW TABLES LIKE 'bom\_" & Pn("TOP") & "'").Count)
+                                          ' A new BOM that was never saved has no table to delete.
+                                          Query(f, Pn("SUB"))
+                                          CollectionAssert.AreEqual({"指定料号对应BOM不存在！"}, Ui.Run(Sub() f.btDelete.PerformClick()))
                                       End Sub)
     End Sub
 

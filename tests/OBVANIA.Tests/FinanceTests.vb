@@ -136,21 +136,22 @@ Public Class FinanceTests
     End Sub
 
     <Test>
-    Public Sub RowsNeedExactlyOneOfIncomeAndExpenseAndEveryRequiredField()
+    Public Sub RowsNeedExactlyOneOfIncomeAndExpenseAndEveryRequiredField(<Values(False, True)> sales As Boolean)
         Ui.LoggedIn("admin", "admin",
             Sub(main)
-                Dim e = Open(main, False), g = e.Grid
+                Dim e = Open(main, sales), g = e.Grid
                 Fill(g, 1, "2024-05-01", "10", "5", "1")  ' both
                 Fill(g, 2, "2024-05-01", "0", "", "2")    ' neither: "0" counts as none
                 Fill(g, 3, "2024-05-01", "abc", "", "3")  ' not a number
                 Fill(g, 4, "2024-05-01", "", "7", "4")    ' no 事由
                 g.Cell(4, DevCols.事由).Text = ""
                 Fill(g, 5, "2024-05-01", "", "7", "5")    ' valid
+                Fill(g, 6, "2024-05-01", "abc", "7", "6") ' a bad amount beside a good one stays as typed
                 CollectionAssert.AreEqual({"输入信息存在错误!"}, Ui.Run(Sub() e.Save.PerformClick()))
                 Dim red = Function(r As Integer, c As Integer) g.Cell(r, c).BackColor = Color.Red
-                Assert.That(red(1, DevCols.收入) And red(1, DevCols.支出) And red(2, DevCols.收入) And red(2, DevCols.支出) And red(3, DevCols.收入) And red(4, DevCols.事由))
-                Assert.AreEqual({"0", "0"}, {g.Cell(4, DevCols.收入).Text, g.Cell(5, DevCols.收入).Text})
-                Assert.AreEqual({Color.White, Color.Green}, {g.Cell(4, 0).BackColor, g.Cell(5, 0).BackColor})
+                Assert.That(red(1, DevCols.收入) And red(1, DevCols.支出) And red(2, DevCols.收入) And red(2, DevCols.支出) And red(3, DevCols.收入) And red(4, DevCols.事由) And red(6, DevCols.收入))
+                Assert.AreEqual({"0", "0", "abc"}, {g.Cell(4, DevCols.收入).Text, g.Cell(5, DevCols.收入).Text, g.Cell(6, DevCols.收入).Text})
+                Assert.AreEqual({Color.White, Color.Green, Color.White}, {g.Cell(4, 0).BackColor, g.Cell(5, 0).BackColor, g.Cell(6, 0).BackColor})
                 Assert.AreEqual("", Stored(e.Table))
             End Sub)
     End Sub

@@ -18,6 +18,7 @@ Public Class LoginTests
         Db.Account(name, "pw", login:="禁止")
         Dim fail As Action(Of Form1) = Sub(main) Assert.Fail("logged in")
         CollectionAssert.AreEqual({"用户密码不正确"}, Ui.LoggedIn("admin", "wrong", fail))
+        CollectionAssert.AreEqual({"用户密码不正确"}, Ui.LoggedIn("admin", "ADMIN", fail))
         CollectionAssert.AreEqual({"用户名不能为空"}, Ui.LoggedIn("", "", fail))
         CollectionAssert.AreEqual({"无登录权限"}, Ui.LoggedIn(name, "pw", fail))
     End Sub

@@ -100,6 +100,12 @@ Public Class PartNumberTests
                 StringAssert.IsMatch("^保存序号: " & no & ", 最小序号: \d+, 最大序号: \d+, 总条数: \d+$", f.lbl_QueryInfo.Text)
                 StringAssert.Contains("成功添加: " & no & "," & pn, CStr(f.lstb_Log.Items(0)))
                 Assert.That(f.tb_PartNumber.AutoCompleteCustomSource.Contains(pn))
+                ' 新建 forgets the supplier too, so the next part saved without one has none.
+                Dim other = NewPn()
+                Fill(f, other, "电感", "1uH", "")
+                f.num_Weight.Value = 2
+                f.bt_Save.PerformClick()
+                Assert.AreEqual("电感|1uH|pcs|2|", Part(other))
             End Sub)
         CollectionAssert.IsEmpty(shown)
     End Sub
@@ -194,7 +200,7 @@ Public Class PartNumberTests
 
     <Test>
     Public Sub ImportSavesEachPastedRowWithSupplier01AndExportWritesTheGrid()
-        Dim a = NewPn(), b = NewPn()
+        Dim a = NewPn(), b = NewPn(), c = NewPn()
         Ui.LoggedIn("admin", "admin",
             Sub(main)
                 Dim f = Entry(main)
@@ -203,13 +209,16 @@ Public Class PartNumberTests
                 Application.DoEvents()
                 Dim g = f.grid_ImportPartNoList
                 ' ERP columns: 料号, 品名, 规格描述, 单位, 单重 (the weight column is the fifth).
-                Clipboard.SetText(a & vbTab & "甲" & vbTab & "规甲" & vbTab & "个" & vbTab & "0.5" & vbCrLf & b & vbTab & "乙" & vbTab & "规乙" & vbTab & vbTab & "0.004" & vbCrLf)
+                Clipboard.SetText(a & vbTab & "甲" & vbTab & "规甲" & vbTab & "个" & vbTab & "0.5" & vbCrLf & b & vbTab & "乙" & vbTab & "规乙" & vbTab & vbTab & "0.004" & vbCrLf &
+                                  c & vbTab & vbTab & "规丙" & vbTab & "个" & vbTab & "1" & vbCrLf)
                 ClickCell(g, 1, 1)
                 Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.V))
-                CollectionAssert.IsEmpty(Ui.Run(Sub() f.btn_ImportAll.PerformClick()))
-                CollectionAssert.AreEqual({"1", "OK", "2", "OK"}, {g.Cell(1, 7).Text, g.Cell(1, 8).Text, g.Cell(2, 7).Text, g.Cell(2, 8).Text})
+                ' Row 3 has no 品名: its save is refused and it is not marked OK.
+                CollectionAssert.AreEqual({"输入属性存在错误！请见红色背景提示"}, Ui.Run(Sub() f.btn_ImportAll.PerformClick()))
+                CollectionAssert.AreEqual({"1", "OK", "2", "OK", "3", ""}, {g.Cell(1, 7).Text, g.Cell(1, 8).Text, g.Cell(2, 7).Text, g.Cell(2, 8).Text, g.Cell(3, 7).Text, g.Cell(3, 8).Text})
                 Assert.AreEqual("甲|规甲|pcs|0.5|01", Part(a))
                 Assert.AreEqual("乙|规乙|pcs|0.01|01", Part(b))
+                Assert.IsNull(Part(c))
                 ' Under MONO_IOMAP=all the code's d:\import.xls is d:/import.xls below the working directory.
                 Dim made = Not Directory.Exists("d:")
                 Directory.CreateDirectory("d:")
