@@ -59,7 +59,7 @@ Public Class CBOM
         cmd += "使用备注 text"
         cmd += ") DEFAULT CHARACTER SET gbk;"
 
-        If (SQL_ExeCommand(CType(6, RIGHTS), cmd)) Then
+        If (SQL_ExeCommand(COL_RIGHTS.BOM管理, cmd)) Then
             Return ERROR_CODE.SUCCESS
         End If
 

@@ -37,7 +37,7 @@ Public Class CBackupManage
         ' Only the row with 序号 = 1 is updated. If that row is absent, the UPDATE changes no rows.
         Dim cmd As String = "UPDATE " & cst_TABLE_NAME & " SET " + m_COLS_NAME(COLS.备份时间) + "='" + MySqlHelper.EscapeString(If(timeString, "")) + "' WHERE " + m_COLS_NAME(COLS.序号) + "=1"
 
-        Return SQL_ExeCommand(CType(6, RIGHTS), cmd)
+        Return SQL_ExeCommand(COL_RIGHTS.BOM管理, cmd)
     End Function
 
     ''' <summary>
@@ -52,7 +52,7 @@ Public Class CBackupManage
 
         Dim resultTable As New DataTable
 
-        If (SQL_Query(CType(6, RIGHTS), cmd, resultTable)) Then
+        If (SQL_Query(COL_RIGHTS.BOM管理, cmd, resultTable)) Then
 
             ' Only the first column of the first row is read, so the row with 序号 = 1 must exist
             ' before this is called.

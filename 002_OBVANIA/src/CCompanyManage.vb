@@ -56,7 +56,7 @@ Public Class CCompanyManage
 
         Dim result As New DataTable
 
-        If (SQL_Query(CType(9, RIGHTS), cmd, result)) Then
+        If (SQL_Query(COL_RIGHTS.公司管理, cmd, result)) Then
             ' SELECT * is read by position from the first row, so columns 1 to 3 must be name,
             ' date and address in that order.
             CopName = result.Rows(0).Item(1)

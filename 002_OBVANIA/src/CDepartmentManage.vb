@@ -55,7 +55,7 @@ Public Class CDepartmentManage
 
         Dim result As New DataTable
 
-        If (SQL_Query(CType(10, RIGHTS), cmd, result)) Then
+        If (SQL_Query(COL_RIGHTS.部门管理, cmd, result)) Then
             ' The cells are converted implicitly. Column 1 must convert to Int32, and columns 2
             ' and 3 to String.
             HeaderID = result.Rows(0).Item(1)

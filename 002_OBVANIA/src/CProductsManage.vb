@@ -90,7 +90,7 @@ Public Class CProductsManage
         qcmd += "'" & SqlText(用途) & "'"
 
         qcmd += ")"
-        If SQL_ExeCommand(CType(5, RIGHTS), qcmd) Then
+        If SQL_ExeCommand(COL_RIGHTS.成品库存管理, qcmd) Then
             Return ERROR_CODE.SUCCESS
         End If
         Return ERROR_CODE.ACCESS

@@ -52,7 +52,7 @@ Public Class CStore
         qcmd += "'" & SqlText(仓库地点) & "'"
 
         qcmd += ")"
-        If SQL_ExeCommand(CType(11, RIGHTS), qcmd) Then
+        If SQL_ExeCommand(COL_RIGHTS.仓库管理, qcmd) Then
             Return ERROR_CODE.SUCCESS
         End If
         ' Any failure of the insert is reported as ACCESS.
@@ -64,7 +64,7 @@ Public Class CStore
         ' column order matches it.
         If (AccessRight And RIGHTS.READ) = 0 Then Return ERROR_CODE.NORIGHT
         Dim qcmd As String = "SELECT * FROM " + cst_TABLE_NAME
-        If SQL_Query(CType(11, RIGHTS), qcmd, rTable) Then
+        If SQL_Query(COL_RIGHTS.仓库管理, qcmd, rTable) Then
             Return ERROR_CODE.SUCCESS
         End If
         Return ERROR_CODE.ACCESS

@@ -280,7 +280,7 @@ Public Class Form_QueryStorage
                 sum = 0
                 ' k starts at COLS.START and moves by 2 per warehouse, in the same order as
                 ' Set_GridTitles built the headers.
-                Dim k As Integer = 5
+                Dim k As Integer = COLS.START
                 '----------------QUERY STORAGE COUNT--------------------
                 For j As Integer = 0 To 仓库列表.Count - 1
                     PartNumber = Grid1.Cell(i, COLS.料号).Text
@@ -329,11 +329,11 @@ Public Class Form_QueryStorage
                                 Grid1.Cell(i, k + 1).Text = strStockLocation
                                 Grid1.Cell(i, COLS.总数量).Font = New Font("Arial", 8.0)
                                 Grid1.Cell(i, COLS.总数量).FontSize = 11.0
-                                Grid1.Cell(i, COLS.总数量).Alignment = CType(10, FlexCell.AlignmentEnum)
+                                Grid1.Cell(i, COLS.总数量).Alignment = FlexCell.AlignmentEnum.CenterCenter
                                 Grid1.Cell(i, COLS.总数量).FontBold = True
                                 Grid1.Cell(i, COLS.总数量).ForeColor = Color.Blue
-                                Grid1.Cell(i, k).Alignment = CType(10, FlexCell.AlignmentEnum)
-                                Grid1.Cell(i, k + 1).Alignment = CType(10, FlexCell.AlignmentEnum)
+                                Grid1.Cell(i, k).Alignment = FlexCell.AlignmentEnum.CenterCenter
+                                Grid1.Cell(i, k + 1).Alignment = FlexCell.AlignmentEnum.CenterCenter
                             End If
                         Else
                             bExist = False
