@@ -18,7 +18,7 @@ Public Class BomTests
 
 #Region "Jobs"
     <Test>
-    Public Sub Job1_QueryLoadsABomOrOffersAnEmptyOne()
+    Public Sub QueryLoadsABomOrOffersAnEmptyOne()
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "R1", "SUB")
                                           MakeBom("TOP", "('SMT','" & Pn("R1") & "',2,'R1,R2',0,'note')", "('DIP','" & Pn("SUB") & "',1,'J1',1,'')")
@@ -38,7 +38,7 @@ Public Class BomTests
     End Sub
 
     <Test>
-    Public Sub Job2_RowsAreEditedAndUpdatedAsAUserWould()
+    Public Sub RowsAreEditedAndUpdatedAsAUserWould()
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "R1", "C1")
                                           Dim f = OpenBoms(main)
@@ -81,7 +81,7 @@ Public Class BomTests
     End Sub
 
     <Test>
-    Public Sub Job3_SaveWalkExportAndDeleteTheBoms()
+    Public Sub SaveWalkExportAndDeleteTheBoms()
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), s_Tag & "-bom.xls")
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "R1", "SUB", "C1")
@@ -114,7 +114,7 @@ Public Class BomTests
     End Sub
 
     <Test>
-    Public Sub Job4_WizardSearchesFillsAndChecksRows()
+    Public Sub WizardSearchesFillsAndChecksRows()
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "R1", "C1")
                                           MakeContext("TOP", "('" & s_Tag & " 10K','R1','R0603','1','','','')", "('100nF','C1','C0603','2','','','')")
@@ -149,7 +149,7 @@ Public Class BomTests
     End Sub
 
     <Test>
-    Public Sub Job5_WizardSavesTheContextAndTheBomAndExports()
+    Public Sub WizardSavesTheContextAndTheBomAndExports()
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), s_Tag & "-wizard.xls")
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "R1", "C1")
@@ -176,7 +176,7 @@ Public Class BomTests
     End Sub
 
     <Test>
-    Public Sub Job6_MergedQueryTotalsEachPartOverTheBoms()
+    Public Sub MergedQueryTotalsEachPartOverTheBoms()
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), s_Tag & "-merged.xls")
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "SUB", "R1", "C1")
