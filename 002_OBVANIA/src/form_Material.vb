@@ -310,10 +310,6 @@ Public Class form_Material
         Dim nItemCount As Integer = Convert.ToInt32(num_Count.Value)
 
         nCount = m_PartNumber.GetStockSum(combo_StoreName.Text, combo_StoreLoc.Text, bOK)
-        If bOK = False Then
-            MsgBox("查询库存失败: 请检查网络连接或联系管理员!")
-            Return
-        End If
 
         ' Balance after this entry, passed to AddItem. Stock 5: withdrawing 3 gives 2, withdrawing
         ' 8 is refused, receiving 4 gives 9.
