@@ -39,7 +39,7 @@ Public Class CSQLInterface
             Cmd.Fill(r_Table)
             bRet = True
         Catch ex As Exception
-            System.Diagnostics.Trace.WriteLine("Query failed: " + ex.ToString())
+
         End Try
         Try
             m_SqlConn.Close()
@@ -65,7 +65,7 @@ Public Class CSQLInterface
                 bRet = True
             End If
         Catch ex As Exception
-            System.Diagnostics.Trace.WriteLine("ExeCommand failed: " + ex.ToString())
+
         End Try
         Try
             m_SqlConn.Close()

@@ -43,7 +43,7 @@ Public Class CMSQL_Interface
             m_SqlAdapter.Fill(r_Table)
             Success = True
         Catch ex As Exception
-            System.Diagnostics.Trace.WriteLine("Query failed: " + ex.ToString())
+            Dim msg As String = ex.Message
         End Try
         Try
             m_SqlConn.Close()
@@ -82,7 +82,7 @@ Public Class CMSQL_Interface
             cm.ExecuteNonQuery()
             Success = True
         Catch ex As Exception
-            System.Diagnostics.Trace.WriteLine("ExeCommand failed: " + ex.ToString())
+            Dim msg As String = ex.Message
         End Try
         Try
             ' cm is still Nothing when Open failed, and the empty Catch absorbs that.
