@@ -171,6 +171,10 @@ Public Class LoginForm1
             ' 打开自动登录功能，保存密码
             My.Settings.TXT_PASSWORD = PasswordTextBox.Text
             My.Settings.Save()
+        Else
+            ' 取消自动登录，清除保存的密码
+            My.Settings.TXT_PASSWORD = ""
+            My.Settings.Save()
         End If
     End Sub
 

@@ -157,6 +157,9 @@ Public Class LoginForm1
 
             My.Settings.TXT_PASSWORD = PasswordTextBox.Text
             My.Settings.Save()
+        Else
+            My.Settings.TXT_PASSWORD = ""
+            My.Settings.Save()
         End If
     End Sub
 
