@@ -78,9 +78,11 @@ Public Class Form1
         '系统记录
         系统记录ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.系统记录) And RIGHTS.READ) <> 0)
         '财务管理
-        财务管理ToolStripMenuItem.Enabled = ((Current_Rights(COL_RIGHTS.财务管理) And RIGHTS.WRITE) <> 0)
+        财务管理ToolStripMenuItem.Enabled = (Current_Rights(COL_RIGHTS.财务管理) <> 0)
         录入ToolStripMenuItem3.Enabled = ((Current_Rights(COL_RIGHTS.财务管理) And RIGHTS.WRITE) <> 0)
         查询ToolStripMenuItem2.Enabled = ((Current_Rights(COL_RIGHTS.财务管理) And RIGHTS.READ) <> 0)
+        ' The menu opens for READ alone, so 销售部 录入 needs WRITE as 开发部 录入 does.
+        tsmi_录入_销售部.Enabled = ((Current_Rights(COL_RIGHTS.财务管理) And RIGHTS.WRITE) <> 0)
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load

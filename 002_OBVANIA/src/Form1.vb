@@ -75,9 +75,10 @@ Public Class Form1
 
 
         'business finance
-        财务管理ToolStripMenuItem.Enabled = CBool(Current_Rights(USER_RIGHTS_INDEX.FINANCIAL_开发) And RIGHTS.WRITE)
+        财务管理ToolStripMenuItem.Enabled = CBool(Current_Rights(USER_RIGHTS_INDEX.FINANCIAL_开发))
         录入ToolStripMenuItem3.Enabled = CBool(Current_Rights(USER_RIGHTS_INDEX.FINANCIAL_开发) And RIGHTS.WRITE)
         查询ToolStripMenuItem2.Enabled = CBool(Current_Rights(USER_RIGHTS_INDEX.FINANCIAL_开发) And RIGHTS.READ)
+        tsmi_录入_销售部.Enabled = CBool(Current_Rights(USER_RIGHTS_INDEX.FINANCIAL_开发) And RIGHTS.WRITE)
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

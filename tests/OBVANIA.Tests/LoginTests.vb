@@ -33,6 +33,14 @@ Public Class LoginTests
                                     Assert.IsFalse(main.系统记录ToolStripMenuItem.Enabled, "系统记录")
                                     Assert.IsFalse(main.财务管理ToolStripMenuItem.Enabled, "财务管理")
                                 End Sub)
+        ' Read-only on 财务管理 reaches its 查询 through the 财务管理 menu.
+        Db.Account(name, "pw", rights:="财务管理=只读")
+        Ui.LoggedIn(name, "pw", Sub(main)
+                                    Assert.IsTrue(main.财务管理ToolStripMenuItem.Enabled, "财务管理")
+                                    Assert.IsTrue(main.查询ToolStripMenuItem2.Enabled, "财务 查询")
+                                    Assert.IsFalse(main.录入ToolStripMenuItem3.Enabled, "财务 录入")
+                                    Assert.IsFalse(main.tsmi_录入_销售部.Enabled, "销售部 录入")
+                                End Sub)
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Assert.IsTrue(main.录入ToolStripMenuItem2.Enabled, "料号 录入")
                                           Assert.IsTrue(main.系统记录ToolStripMenuItem.Enabled, "系统记录")
@@ -82,6 +90,12 @@ Public Class MainWindowTests
                                     DirectCast(f, Form1).退出ToolStripMenuItem.PerformClick()
                                 End Sub)
             Assert.IsTrue(loggedIn, "auto-login")
+            ' Unticking auto-login forgets the saved password.
+            Dim last As New LoginForm1
+            last.Show()
+            last.chk_AutoLogin.Checked = False
+            Assert.AreEqual("", settings.TXT_PASSWORD)
+            last.Dispose()
         Finally
             settings.CHK_AUTOLOGIN = False
             settings.CHK_SAVEUSERNAME = False
