@@ -285,6 +285,7 @@ Public Class form_PartNumber
         num_Weight.Value = 0.0
         ' The supplier box is a drop-down list: Text = "" leaves its selection, SelectedIndex clears it.
         combo_Supplier.SelectedIndex = -1
+        strSupplierID = ""
         PictureBox1.BackgroundImage = Nothing
 
         Dim Name As String = ""
@@ -452,6 +453,8 @@ Public Class form_PartNumber
             End If
         Next APPENDROW
         '完成导入
+        ' The rows' supplier "01" is not kept for the next part saved by hand.
+        strSupplierID = ""
     End Sub
 
     Private Sub cb_AutoOverWrite_CheckedChanged(sender As Object, e As EventArgs) Handles cb_AutoOverWrite.CheckedChanged

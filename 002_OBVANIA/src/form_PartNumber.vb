@@ -327,6 +327,7 @@ Public Class form_PartNumber
         combo_Unit.Text = ""
         num_Weight.Value = 0
         combo_Supplier.Text = ""
+        strSupplierID = ""
         PictureBox1.BackgroundImage = Nothing
 
         Name = ""
@@ -499,6 +500,7 @@ Public Class form_PartNumber
             ' The grid has 10000 rows, so 9999 is the last index.
             If iRow > 9999 Then Exit While
         End While
+        strSupplierID = ""
 
 
     End Sub

@@ -106,8 +106,13 @@ Public Class PartNumberTests
                 f.num_Weight.Value = 2
                 f.bt_Save.PerformClick()
                 Assert.AreEqual("电感|1uH|pcs|2|", Part(other))
+                ' So does 查询: after a save with supplier 01, the part shown with none is saved with none.
+                f.tb_PartNumber.Text = pn : f.bt_Query.PerformClick() : f.bt_Save.PerformClick()
+                f.tb_PartNumber.Text = other : f.bt_Query.PerformClick() : f.bt_Save.PerformClick()
+                Assert.AreEqual("电感|1uH|pcs|2|", Part(other))
             End Sub)
-        CollectionAssert.IsEmpty(shown)
+        Assert.AreEqual(2, shown.Where(Function(m) m.StartsWith("当前料号已经存在")).Count())
+        Assert.AreEqual(2, shown.Count)
     End Sub
 
     <Test>
@@ -219,6 +224,11 @@ Public Class PartNumberTests
                 Assert.AreEqual("甲|规甲|pcs|0.5|01", Part(a))
                 Assert.AreEqual("乙|规乙|pcs|0.01|01", Part(b))
                 Assert.IsNull(Part(c))
+                ' A part then saved by hand with the supplier box empty doesn't get their 01.
+                Dim d = NewPn()
+                f.tb_PartNumber.Text = d : f.tb_Name.Text = "丁" : f.tb_Descr.Text = "规丁"
+                f.bt_Save.PerformClick()
+                Assert.AreEqual("丁|规丁|pcs|1|", Part(d))
                 ' Under MONO_IOMAP=all the code's d:\import.xls is d:/import.xls below the working directory.
                 Dim made = Not Directory.Exists("d:")
                 Directory.CreateDirectory("d:")
