@@ -409,6 +409,36 @@ Public Class form_BomManage
         Next i
         Return bCheckRet
     End Function
+
+    ''' <summary>
+    ''' CheckPNValid for the wizard grid that the context menus save: a row with a PN needs a known
+    ''' PN and a numeric 用量. Rows with only 注释 pass. Bad cells turn red.
+    ''' </summary>
+    Private Function CheckSourcePNValid() As Boolean
+        Dim bFind As Boolean
+        Dim bCheckRet As Boolean = True
+        Dim PNTotalUsedNum As Long
+        For i = 1 To GrdSourceBom.Rows - 1
+            ' A checked row is light green, as GrdSourceBom_CellChange colours it.
+            Dim rowColor As Color = If(GrdSourceBom.Cell(i, SourceGridCols.校验).BooleanValue, Color.LightGreen, GrdSourceBom.BackColor1)
+            GrdSourceBom.Cell(i, SourceGridCols.料号PN).BackColor = rowColor
+            GrdSourceBom.Cell(i, SourceGridCols.用量).BackColor = rowColor
+            Dim PN As String = GrdSourceBom.Cell(i, SourceGridCols.料号PN).Text
+            If PN.Length > 0 Then
+                If m_PartNumber.CheckPartNumber(PN, bFind) <> ERROR_CODE.SUCCESS OrElse Not bFind Then
+                    GrdSourceBom.Cell(i, SourceGridCols.料号PN).BackColor = Color.Red
+                    bCheckRet = False
+                End If
+                Try
+                    PNTotalUsedNum = GrdSourceBom.Cell(i, SourceGridCols.用量).Text
+                Catch ex As Exception
+                    GrdSourceBom.Cell(i, SourceGridCols.用量).BackColor = Color.Red
+                    bCheckRet = False
+                End Try
+            End If
+        Next i
+        Return bCheckRet
+    End Function
     Private Function SaveBomItems(ByVal bomName As String) As Boolean
         Dim bResult As Boolean = True
         Dim rowIndex, colIndex As Integer
@@ -1608,7 +1638,7 @@ Public Class form_BomManage
         End If
 
         '检查当前保存是否正确
-        If Not CheckPNValid() Then
+        If Not CheckSourcePNValid() Then
             MsgBox("输入信息存在错误，不能进行保存!")
             Exit Sub
         End If
@@ -1647,7 +1677,7 @@ Public Class form_BomManage
         End If
 
         '检查当前保存是否正确
-        If Not CheckPNValid() Then
+        If Not CheckSourcePNValid() Then
             MsgBox("输入信息存在错误，不能进行保存!")
             Exit Sub
         End If

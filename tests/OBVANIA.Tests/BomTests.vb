@@ -235,6 +235,27 @@ Public Class BomTests
     End Sub
 
     <Test>
+    Public Sub WizardSavesCheckTheWizardRowsNotTheBomGrid()
+        Ui.LoggedIn("admin", "admin", Sub(main)
+                                          Parts("TOP", "R1")
+                                          Dim f = OpenWizard(main, "TOP", MsgBoxResult.Yes)
+                                          Dim g = f.GrdSourceBom
+                                          SetRow(f.Grid1, 1, "", "NOSUCH-" & s_Tag, "1", "", "0", "")
+                                          SetCells(g, 1, "10K", "R1", "R0603", "x", "", "SMT", "NOSUCH-" & s_Tag)
+                                          SetCells(g, 2, "NC", "R2")
+                                          CollectionAssert.AreEqual({"输入信息存在错误，不能进行保存!"}, Ui.Run(Sub() f.保存至数据库ToolStripMenuItem.PerformClick()))
+                                          CollectionAssert.AreEqual({"输入信息存在错误，不能进行保存!"}, Ui.Run(Sub() f.保存至数据库BOM表ToolStripMenuItem.PerformClick()))
+                                          Assert.AreEqual(Drawing.Color.Red, g.Cell(1, form_BomManage.SourceGridCols.料号PN).BackColor)
+                                          Assert.AreEqual(Drawing.Color.Red, g.Cell(1, form_BomManage.SourceGridCols.用量).BackColor)
+                                          CollectionAssert.IsEmpty(Sql("SHOW TABLES LIKE 'bom\_" & Pn("TOP") & "%'"))
+                                          ' Good wizard rows save, whatever the BOM grid holds.
+                                          SetCells(g, 1, "10K", "R1", "R0603", "2", "", "SMT", Pn("R1"))
+                                          CollectionAssert.AreEqual({"保存料表:" & Pn("TOP") & "成功"}, Ui.Run(Sub() f.保存至数据库BOM表ToolStripMenuItem.PerformClick()))
+                                          Assert.AreEqual(g.BackColor1, g.Cell(1, form_BomManage.SourceGridCols.料号PN).BackColor)
+                                      End Sub)
+    End Sub
+
+    <Test>
     Public Sub WizardUpdatesMergesInsertsDeletesAndClearsRows()
         Ui.LoggedIn("admin", "admin", Sub(main)
                                           Parts("TOP", "R1", "C1")
