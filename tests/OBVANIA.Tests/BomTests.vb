@@ -248,7 +248,7 @@ Public Class BomTests
                                           Assert.AreEqual(Drawing.Color.Red, g.Cell(1, form_BomManage.SourceGridCols.料号PN).BackColor)
                                           Assert.AreEqual(Drawing.Color.Red, g.Cell(1, form_BomManage.SourceGridCols.用量).BackColor)
                                           CollectionAssert.IsEmpty(Sql("SHOW TABLES LIKE 'bom\_" & Pn("TOP") & "%'"))
-                                          ' Good wizard rows save, whatever the BOM grid holds.
+                                          ' Good wizard rows, and row 2 with only 注释, save whatever the BOM grid holds.
                                           SetCells(g, 1, "10K", "R1", "R0603", "2", "", "SMT", Pn("R1"))
                                           CollectionAssert.AreEqual({"保存料表:" & Pn("TOP") & "成功"}, Ui.Run(Sub() f.保存至数据库BOM表ToolStripMenuItem.PerformClick()))
                                           Assert.AreEqual(g.BackColor1, g.Cell(1, form_BomManage.SourceGridCols.料号PN).BackColor)

@@ -111,8 +111,7 @@ Public Class PartNumberTests
                 f.tb_PartNumber.Text = other : f.bt_Query.PerformClick() : f.bt_Save.PerformClick()
                 Assert.AreEqual("电感|1uH|pcs|2|", Part(other))
             End Sub)
-        Assert.AreEqual(2, shown.Where(Function(m) m.StartsWith("当前料号已经存在")).Count())
-        Assert.AreEqual(2, shown.Count)
+        Assert.That(shown, Has.Count.EqualTo(2) And Has.All.StartsWith("当前料号已经存在"))
     End Sub
 
     <Test>
